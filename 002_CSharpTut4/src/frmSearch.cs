@@ -451,6 +451,7 @@ namespace CSharp_Tut4
 			// As a child of the grid, the combo is placed in grid coordinates, which is what
 			// GetCurrentCellBounds returns.
 			DataGrid1.Controls.Add(MyCombo);
+			MyCombo.TextChanged += new System.EventHandler(this.MyCombo_TextChanged);
 
 		}
 

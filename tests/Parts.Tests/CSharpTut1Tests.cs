@@ -52,11 +52,6 @@ namespace Parts.Tests
         }
 
         [Fact]
-        public void CloseDisposesTheForm()
-        {
-            var form = Show<frmSearch>();
-            Click(form, "cmdClose");
-            Assert.True(form.IsDisposed);
-        }
+        public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
     }
 }

@@ -32,6 +32,13 @@ namespace Parts.Tests
             Application.DoEvents();
         }
 
+        public static void AssertCloseDisposes<T>() where T : Form, new()
+        {
+            var form = Show<T>();
+            Click(form, "cmdClose");
+            Assert.True(form.IsDisposed);
+        }
+
         // Runs the action and returns the text of the message box it shows (null when none),
         // closing the box as a user would.
         public static string Message(Action action)

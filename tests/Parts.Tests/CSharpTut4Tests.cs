@@ -1,0 +1,80 @@
+using System.Data;
+using System.Windows.Forms;
+using CSharp_Tut4;
+using Xunit;
+using static Parts.Tests.FormDriver;
+
+namespace Parts.Tests
+{
+    public class CSharpTut4Tests
+    {
+        static int GridRows(Form form) => ((DataTable)Get<DataGrid>(form, "DataGrid1").DataSource).Rows.Count;
+
+        [Fact]
+        public void FindShowsTheFirstInvoiceAndItsItems()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Assert.Equal("1001", Text(form, "txtInvoiceNo"));
+            Assert.Equal("Atlantic Outfitters", Text(form, "txtCompanyName"));
+            Assert.Equal(2, GridRows(form));
+            form.Dispose();
+        }
+
+        [Fact]
+        public void MovesReloadTheItemsOfTheInvoiceShown()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Click(form, "cmdNavigate2");
+            Assert.Equal("1002", Text(form, "txtInvoiceNo"));
+            Assert.Equal(3, GridRows(form));
+            Click(form, "cmdNavigate3");
+            Click(form, "cmdNavigate1");
+            Assert.Equal("1003", Text(form, "txtInvoiceNo"));
+            Assert.Equal("1003", ((DataTable)Get<DataGrid>(form, "DataGrid1").DataSource).Rows[0]["INVOICE_NO"].ToString());
+            Click(form, "cmdNavigate0");
+            Assert.Equal(2, GridRows(form));
+            form.Dispose();
+        }
+
+        [Fact]
+        public void SaveWritesTheComboColourAndTypedCells()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            var grid = Get<DataGrid>(form, "DataGrid1");
+            try
+            {
+                grid.CurrentCell = new DataGridCell(0, 4);
+                Get<ComboBox>(form, "MyCombo").Text = "Yellow";
+                grid[0, 5] = 7;
+                grid[0, 6] = 30.25m;
+                grid.CurrentCell = new DataGridCell(1, 0);
+                Assert.Equal("Records Updated", Message(() => Click(form, "cmdSave")));
+                Assert.Equal("Yellow", Sql("SELECT COLOR FROM INVOICE_ITEM WHERE INVOICE_NO = 1001 AND ITEM_NO = 1"));
+                Assert.Equal("7 30.25", Sql("SELECT CONCAT(QUANTITY, ' ', ITEM_PRICE) FROM INVOICE_ITEM WHERE INVOICE_NO = 1001 AND ITEM_NO = 1"));
+            }
+            finally
+            {
+                Sql("UPDATE INVOICE_ITEM SET COLOR = 'Blue', QUANTITY = 10, ITEM_PRICE = 25.50 WHERE INVOICE_NO = 1001 AND ITEM_NO = 1");
+                form.Dispose();
+            }
+        }
+
+        [Fact]
+        public void ClearEmptiesTheBoxesAndHidesTheGrid()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Click(form, "cmdClearFields");
+            Assert.Equal("", Text(form, "txtInvoiceNo") + Text(form, "txtCompanyName"));
+            Assert.False(Get<DataGrid>(form, "DataGrid1").Visible);
+            Assert.True(Get<Button>(form, "cmdFind").Enabled);
+            form.Dispose();
+        }
+
+        [Fact]
+        public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
+    }
+}

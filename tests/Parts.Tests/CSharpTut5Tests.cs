@@ -1,0 +1,91 @@
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Windows.Forms;
+using CSharp_Tut5;
+using Xunit;
+using static Parts.Tests.FormDriver;
+
+namespace Parts.Tests
+{
+    public class CSharpTut5Tests
+    {
+        static Color Photo(Form form) => ((Bitmap)Get<PictureBox>(form, "photo").Image).GetPixel(1, 1);
+
+        // A one-colour bitmap file, as a user would pick in the dialog.
+        public static string ImageFile(Color color, ImageFormat format, string extension)
+        {
+            string path = Path.Combine(Path.GetTempPath(), "photo-" + color.Name + extension);
+            using (var image = new Bitmap(4, 4))
+            {
+                using (var g = Graphics.FromImage(image)) g.Clear(color);
+                image.Save(path, format);
+            }
+            return path;
+        }
+
+        [Fact]
+        public void FindAndMovesShowThePhotoOfTheRowShown()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Assert.Equal("101", Text(form, "txtEmployeeID"));
+            Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), Photo(form).ToArgb());
+            Click(form, "cmdNavigate2");
+            Assert.Equal("102", Text(form, "txtEmployeeID"));
+            Assert.Equal(Color.FromArgb(0, 160, 0).ToArgb(), Photo(form).ToArgb());
+            Click(form, "cmdNavigate3");
+            Assert.Equal(Color.FromArgb(128, 0, 128).ToArgb(), Photo(form).ToArgb());
+            Click(form, "cmdNavigate1");
+            Click(form, "cmdNavigate0");
+            Assert.Equal("101", Text(form, "txtEmployeeID"));
+            form.Dispose();
+        }
+
+        [Fact]
+        public void SaveStoresTheChosenImageForTheEmployeeShown()
+        {
+            object before = Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 102");
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Click(form, "cmdNavigate2");
+            string file = ImageFile(Color.Cyan, ImageFormat.Bmp, ".bmp");
+            try
+            {
+                Assert.True(form.SavePictureToDB(file));
+                Assert.Equal(File.ReadAllBytes(file), (byte[])Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 102"));
+                Click(form, "cmdClearFields");
+                Click(form, "cmdFind");
+                Click(form, "cmdNavigate2");
+                Assert.Equal(Color.Cyan.ToArgb(), Photo(form).ToArgb());
+                Get<TextBox>(form, "txtEmployeeID").Text = "999";
+                Assert.False(form.SavePictureToDB(file));
+            }
+            finally
+            {
+                Sql("UPDATE EMPLOYEE SET PHOTO1 = :p0 WHERE EMPLOYEE_ID = 102", before);
+                form.Dispose();
+            }
+        }
+
+        [Fact]
+        public void ClearHidesThePhotoAndEmptiesTheRows()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdFind");
+            Click(form, "cmdClearFields");
+            Assert.False(Get<PictureBox>(form, "photo").Visible);
+            Assert.Equal("", Text(form, "txtEmployeeID"));
+            Click(form, "cmdFind");
+            Click(form, "cmdNavigate3");
+            Assert.Equal("105", Text(form, "txtEmployeeID"));
+            Assert.Equal(5, BindingCount(form));
+            form.Dispose();
+        }
+
+        static int BindingCount(Form form) => form.BindingContext[Get<System.Data.DataSet>(form, "ds"), "EMPLOYEE"].Count;
+
+        [Fact]
+        public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
+    }
+}
