@@ -328,7 +328,7 @@ namespace JSharp_Tut1
         * The main entry point for the application.
         */
         [System.STAThread]
-        public static void main(String[] args)
+        public static void Main(String[] args)
         {
             Application.Run(new frmSearch());
         } //main

@@ -343,7 +343,7 @@ public class frmSearch: Form
 	}
 
 	[STAThread]
-	public static void main(String[] args) {
+	public static void Main(String[] args) {
 		Application.Run(new frmSearch());
 	}
 

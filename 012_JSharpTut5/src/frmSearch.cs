@@ -318,7 +318,7 @@ namespace JSharp_Tut5
 		/// The main entry point for the application.
 		/// </summary>
 		[STAThread]
-		public static void  main(String[] args)
+		public static void  Main(String[] args)
 		{
 			Application.Run(new frmSearch());
 		}

@@ -1,19 +1,23 @@
 using System.Data;
 using System.Windows.Forms;
-using CSharp_Tut4;
 using Xunit;
 using static Parts.Tests.FormDriver;
 
 namespace Parts.Tests
 {
-    public class CSharpTut4Tests
+    public class CSharpTut4Tests : InvoiceEditTests<CSharp_Tut4.frmSearch> { }
+
+    public class JSharpTut4Tests : InvoiceEditTests<JSharp_Tut4.frmSearch> { }
+
+    // Invoice browse and update: the jobs of parts 002 and 011, whose forms share their names.
+    public abstract class InvoiceEditTests<T> where T : Form, new()
     {
         static int GridRows(Form form) => ((DataTable)Get<DataGrid>(form, "DataGrid1").DataSource).Rows.Count;
 
         [Fact]
         public void FindShowsTheFirstInvoiceAndItsItems()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Assert.Equal("1001", Text(form, "txtInvoiceNo"));
             Assert.Equal("Atlantic Outfitters", Text(form, "txtCompanyName"));
@@ -24,7 +28,7 @@ namespace Parts.Tests
         [Fact]
         public void MovesReloadTheItemsOfTheInvoiceShown()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Click(form, "cmdNavigate2");
             Assert.Equal("1002", Text(form, "txtInvoiceNo"));
@@ -41,7 +45,7 @@ namespace Parts.Tests
         [Fact]
         public void SaveWritesTheComboColourAndTypedCells()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             var grid = Get<DataGrid>(form, "DataGrid1");
             try
@@ -65,7 +69,7 @@ namespace Parts.Tests
         [Fact]
         public void ClearEmptiesTheBoxesAndHidesTheGrid()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Click(form, "cmdClearFields");
             Assert.Equal("", Text(form, "txtInvoiceNo") + Text(form, "txtCompanyName"));
@@ -75,6 +79,6 @@ namespace Parts.Tests
         }
 
         [Fact]
-        public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
+        public void CloseDisposesTheForm() => AssertCloseDisposes<T>();
     }
 }

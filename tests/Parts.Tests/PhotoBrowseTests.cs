@@ -2,14 +2,20 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Windows.Forms;
-using CSharp_Tut5;
 using Xunit;
 using static Parts.Tests.FormDriver;
 
 namespace Parts.Tests
 {
-    public class CSharpTut5Tests
+    public class CSharpTut5Tests : PhotoBrowseTests<CSharp_Tut5.frmSearch> { }
+
+    public class JSharpTut5Tests : PhotoBrowseTests<JSharp_Tut5.frmSearch> { }
+
+    // Employee browse with photo: the jobs of parts 003 and 012, whose forms share their names.
+    public abstract class PhotoBrowseTests<T> where T : Form, new()
     {
+        static bool SavePictureToDB(T form, string file) => (bool)typeof(T).GetMethod("SavePictureToDB").Invoke(form, new object[] { file });
+
         static Color Photo(Form form) => ((Bitmap)Get<PictureBox>(form, "photo").Image).GetPixel(1, 1);
 
         // A one-colour bitmap file, as a user would pick in the dialog.
@@ -27,7 +33,7 @@ namespace Parts.Tests
         [Fact]
         public void FindAndMovesShowThePhotoOfTheRowShown()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Assert.Equal("101", Text(form, "txtEmployeeID"));
             Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), Photo(form).ToArgb());
@@ -46,20 +52,20 @@ namespace Parts.Tests
         public void SaveStoresTheChosenImageForTheEmployeeShown()
         {
             object before = Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 102");
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Click(form, "cmdNavigate2");
             string file = ImageFile(Color.Cyan, ImageFormat.Bmp, ".bmp");
             try
             {
-                Assert.True(form.SavePictureToDB(file));
+                Assert.True(SavePictureToDB(form, file));
                 Assert.Equal(File.ReadAllBytes(file), (byte[])Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 102"));
                 Click(form, "cmdClearFields");
                 Click(form, "cmdFind");
                 Click(form, "cmdNavigate2");
                 Assert.Equal(Color.Cyan.ToArgb(), Photo(form).ToArgb());
                 Get<TextBox>(form, "txtEmployeeID").Text = "999";
-                Assert.False(form.SavePictureToDB(file));
+                Assert.False(SavePictureToDB(form, file));
             }
             finally
             {
@@ -71,7 +77,7 @@ namespace Parts.Tests
         [Fact]
         public void ClearHidesThePhotoAndEmptiesTheRows()
         {
-            var form = Show<frmSearch>();
+            var form = Show<T>();
             Click(form, "cmdFind");
             Click(form, "cmdClearFields");
             Assert.False(Get<PictureBox>(form, "photo").Visible);
@@ -86,6 +92,6 @@ namespace Parts.Tests
         static int BindingCount(Form form) => form.BindingContext[Get<System.Data.DataSet>(form, "ds"), "EMPLOYEE"].Count;
 
         [Fact]
-        public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
+        public void CloseDisposesTheForm() => AssertCloseDisposes<T>();
     }
 }
