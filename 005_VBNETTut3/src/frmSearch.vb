@@ -40,7 +40,7 @@ Public Class frmSearch
         txtAmountPaid.DataBindings.Clear()
 
         ' Bind to ds and its Invoice table so the navigation buttons, which move
-        ' BindingContext(ds, "Invoice"), also change what these boxes show.
+        ' BindingContext(ds, "INVOICE"), also change what these boxes show.
         txtCompanyID.DataBindings.Add( _
         New Binding("Text", ds, "INVOICE.COMPANY_ID"))
         txtCompanyName.DataBindings.Add( _
@@ -67,7 +67,7 @@ Public Class frmSearch
         "DATE_PAID, AMOUNT_PAID FROM INVOICE", conn)
         adaptor = New Gupta.SQLBase.Data.SQLBaseDataAdapter(com)
         ds = New DataSet()
-        ' The table name "Invoice" is what the bindings and navigation look up.
+        ' The bindings and navigation look this table up as "INVOICE"; the DataSet finds it in any case.
         adaptor.Fill(ds, "Invoice")
         conn.Close()
 
@@ -111,24 +111,24 @@ Public Class frmSearch
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
         ' Each move reloads the line items for the invoice number now shown.
-        Me.BindingContext(ds, "Invoice").Position = 0
+        Me.BindingContext(ds, "INVOICE").Position = 0
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
         ' The position is clamped to the row range, so Previous on the first row stays there.
-        Me.BindingContext(ds, "Invoice").Position -= 1
+        Me.BindingContext(ds, "INVOICE").Position -= 1
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
-        Me.BindingContext(ds, "Invoice").Position += 1
+        Me.BindingContext(ds, "INVOICE").Position += 1
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
         ' Adding Count goes past the end and is clamped to the last row.
-        Me.BindingContext(ds, "Invoice").Position += Me.BindingContext(ds, "Invoice").Count
+        Me.BindingContext(ds, "INVOICE").Position += Me.BindingContext(ds, "INVOICE").Count
         CreateInvoiceSet()
     End Sub
 

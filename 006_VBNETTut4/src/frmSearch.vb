@@ -147,8 +147,8 @@ Partial Public Class frmSearch
         'to populate the text controls from different tables
         txtCompanyID.DataBindings.Add(New System.Windows.Forms.Binding _
             ("Text", ds, "INVOICE.COMPANY_ID"))
-        ' The binding manager key ignores case, so "INVOICE" here and "Invoice" in the navigation
-        ' buttons share one position.
+        ' The navigation buttons move BindingContext(ds, "INVOICE"), the same key as here, since
+        ' the binding manager key may be case-sensitive.
         txtCompanyName.DataBindings.Add(New System.Windows.Forms.Binding _
             ("Text", ds, "INVOICE.COMPANY_NAME"))
         txtStatus.DataBindings.Add(New System.Windows.Forms.Binding _
@@ -271,7 +271,7 @@ Partial Public Class frmSearch
     Handles cmdNavigate0.Click
         ' Moving the position updates txtInvoiceNo through its binding, and CreateInvoiceSet reads
         ' that text, so the move must come first.
-        BindingContext(ds, "Invoice").Position = 0
+        BindingContext(ds, "INVOICE").Position = 0
         'Note that you must click the find button to display data.
         CreateInvoiceSet()
     End Sub
@@ -280,14 +280,14 @@ Partial Public Class frmSearch
     Handles cmdNavigate1.Click
         ' At the first row this stays at 0, just as the next button stays put on the last row. The
         ' items are reloaded either way.
-        BindingContext(ds, "Invoice").Position -= 1
+        BindingContext(ds, "INVOICE").Position -= 1
         'Note that you must click the find button to display data.
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdNavigate2.Click
-        BindingContext(ds, "Invoice").Position += 1
+        BindingContext(ds, "INVOICE").Position += 1
         'Note that you must click the find button to display data.
         CreateInvoiceSet()
     End Sub
@@ -296,7 +296,7 @@ Partial Public Class frmSearch
     Handles cmdNavigate3.Click
         ' The Position setter clamps to the last row, so adding Count always lands there. For
         ' example, with 10 invoices at position 3, the value 13 becomes 9.
-        BindingContext(ds, "Invoice").Position += BindingContext(ds, "Invoice").Count
+        BindingContext(ds, "INVOICE").Position += BindingContext(ds, "INVOICE").Count
         'Note that you must click the find button to display data.
         CreateInvoiceSet()
     End Sub
