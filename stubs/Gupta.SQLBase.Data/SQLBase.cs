@@ -102,7 +102,7 @@ namespace Gupta.SQLBase.Data
 
         public SQLBaseParameter Add(SQLBaseParameter value) { items.Add(value); return value; }
         public SQLBaseParameter Add(string parameterName, DbType dbType) => Add(new SQLBaseParameter(parameterName, dbType));
-        public SQLBaseParameter Add(string parameterName, DbType dbType, int size) => Add(new SQLBaseParameter(parameterName, dbType, size));
+        public SQLBaseParameter Add(string parameterName, DbType dbType, long size) => Add(new SQLBaseParameter(parameterName, dbType, (int)size));
         public SQLBaseParameter Add(string parameterName, DbType dbType, string sourceColumn) => Add(new SQLBaseParameter(parameterName, dbType, sourceColumn));
 
         public new SQLBaseParameter this[int index] => items[index];

@@ -37,19 +37,15 @@ Module FormDriver
         Assert.True(form.IsDisposed)
     End Sub
 
-    ' Runs the action and returns the text of the message box it shows (Nothing when none),
-    ' closing the box as a user would.
-    Function Message(action As Action) As String
-        Dim shown As String = Nothing
+    ' Runs the action while a user answers the first modal form that answer takes (it returns
+    ' True for the form it has answered).
+    Sub Answer(action As Action, answer As Func(Of Form, Boolean))
+        Dim answered As Boolean = False
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub(sender, e)
-                For Each open As Form In Application.OpenForms
-                    If open.GetType().Name = "MessageBoxForm" Then
-                        shown = CStr(open.GetType().GetField("msgbox_text", Members).GetValue(open))
-                        open.Close()
-                        Return
-                    End If
+                For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If Not answered AndAlso answer(open) Then answered = True
                 Next
             End Sub
         timer.Start()
@@ -58,7 +54,40 @@ Module FormDriver
         Finally
             timer.Dispose()
         End Try
+    End Sub
+
+    ' Runs the action and returns the text of the message box it shows (Nothing when none),
+    ' closing the box as a user would.
+    Function Message(action As Action) As String
+        Dim shown As String = Nothing
+        Answer(action,
+            Function(open)
+                If open.GetType().Name <> "MessageBoxForm" Then Return False
+                shown = CStr(open.GetType().GetField("msgbox_text", Members).GetValue(open))
+                open.Close()
+                Return True
+            End Function)
         Return shown
+    End Function
+
+    ' Answers a file dialog: types the file name when one is given, then presses the button.
+    Function FileDialog(button As String, Optional fileName As String = Nothing) As Func(Of Form, Boolean)
+        Return Function(open)
+                   If open.GetType().Name <> "DialogForm" Then Return False
+                   Dim all = AllControls(open)
+                   If fileName IsNot Nothing Then all.OfType(Of ComboBox)().First(Function(box) box.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                   all.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    Function AllControls(parent As Control) As List(Of Control)
+        Dim found As New List(Of Control)
+        For Each child As Control In parent.Controls
+            found.Add(child)
+            found.AddRange(AllControls(child))
+        Next
+        Return found
     End Function
 
     ' One statement against the island database through the stand-in, for a test's own set-up,
