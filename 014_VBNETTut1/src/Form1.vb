@@ -117,11 +117,11 @@ Public Class Form1
         txtSalary.DataBindings.Clear()
 
         ' Add Data Binding
-        txtEmployeeID.DataBindings.Add(New Binding("Text", ds, "EMPLOYEE.EMPLOYEE_ID"))
-        txtLastName.DataBindings.Add(New Binding("Text", ds, "EMPLOYEE.LAST_NAME"))
-        txtFirstName.DataBindings.Add(New Binding("Text", ds, "EMPLOYEE.FIRST_NAME"))
-        txtEmail.DataBindings.Add(New Binding("Text", ds, "EMPLOYEE.EMAIL"))
-        txtSalary.DataBindings.Add(New Binding("Text", ds, "EMPLOYEE.CURRENT_SALARY"))
+        txtEmployeeID.DataBindings.Add(New Binding("Text", ds, "Employee.EMPLOYEE_ID"))
+        txtLastName.DataBindings.Add(New Binding("Text", ds, "Employee.LAST_NAME"))
+        txtFirstName.DataBindings.Add(New Binding("Text", ds, "Employee.FIRST_NAME"))
+        txtEmail.DataBindings.Add(New Binding("Text", ds, "Employee.EMAIL"))
+        txtSalary.DataBindings.Add(New Binding("Text", ds, "Employee.CURRENT_SALARY"))
 
         ' New bindings start at row 0. An empty result makes Rows(0) throw here.
         ShowPhoto(0)
