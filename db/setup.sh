@@ -3,10 +3,10 @@
 # stand-in (stubs/Gupta.SQLBase.Data) logs in with over TCP, and loads every schema file here.
 set -e
 cd "$(dirname "$0")"
-if ! mysqladmin ping --silent 2>/dev/null; then
+if ! mysqladmin ping --silent > /dev/null 2>&1; then
   mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld 2>/dev/null || true
   (mysqld_safe --bind-address=127.0.0.1 > /dev/null 2>&1 &)
-  for i in $(seq 60); do mysqladmin ping --silent 2>/dev/null && break; sleep 1; done
+  for i in $(seq 60); do mysqladmin ping --silent > /dev/null 2>&1 && break; sleep 1; done
 fi
 mysql -u root <<SQL
 CREATE USER IF NOT EXISTS 'sqlbase'@'127.0.0.1' IDENTIFIED BY 'sqlbase';
