@@ -1,0 +1,1 @@
+<%@ Application Inherits="ASPNET_Tut1.Global" %>
