@@ -6,7 +6,7 @@ Public Class AxCommonDialog
     Inherits Control
     Implements System.ComponentModel.ISupportInitialize
 
-    Public Const CancelErrorNumber As Integer = 32755
+    Private Const CancelErrorNumber As Integer = 32755
 
     Public Property OcxState As AxHost.State
     Public Property DialogTitle As String = ""

@@ -28,7 +28,7 @@ namespace Gupta.SQLBase.Data
 
     public sealed class SQLBaseConnection : DbConnection
     {
-        public const string ServerSetting = "SQLBASE_SERVER";
+        const string ServerSetting = "SQLBASE_SERVER";
         const string DefaultServer = "Server=127.0.0.1;Port=3306;User ID=sqlbase;Password=sqlbase;SslMode=None";
 
         string connectionString = "";
@@ -77,11 +77,7 @@ namespace Gupta.SQLBase.Data
 
         public SQLBaseParameter(string parameterName, object value) { ParameterName = parameterName; Value = value; }
 
-        public SQLBaseParameter(string parameterName, DbType dbType) { ParameterName = parameterName; DbType = dbType; }
-
-        public SQLBaseParameter(string parameterName, DbType dbType, int size) : this(parameterName, dbType) { Size = size; }
-
-        public SQLBaseParameter(string parameterName, DbType dbType, string sourceColumn) : this(parameterName, dbType) { SourceColumn = sourceColumn; }
+        public SQLBaseParameter(string parameterName, DbType dbType, string sourceColumn) { ParameterName = parameterName; DbType = dbType; SourceColumn = sourceColumn; }
 
         public override DbType DbType { get; set; } = DbType.String;
         public override ParameterDirection Direction { get; set; } = ParameterDirection.Input;
@@ -101,8 +97,8 @@ namespace Gupta.SQLBase.Data
         readonly List<SQLBaseParameter> items = new List<SQLBaseParameter>();
 
         public SQLBaseParameter Add(SQLBaseParameter value) { items.Add(value); return value; }
-        public SQLBaseParameter Add(string parameterName, DbType dbType) => Add(new SQLBaseParameter(parameterName, dbType));
-        public SQLBaseParameter Add(string parameterName, DbType dbType, long size) => Add(new SQLBaseParameter(parameterName, dbType, (int)size));
+        public SQLBaseParameter Add(string parameterName, DbType dbType) => Add(new SQLBaseParameter { ParameterName = parameterName, DbType = dbType });
+        public SQLBaseParameter Add(string parameterName, DbType dbType, long size) => Add(new SQLBaseParameter { ParameterName = parameterName, DbType = dbType, Size = (int)size });
         public SQLBaseParameter Add(string parameterName, DbType dbType, string sourceColumn) => Add(new SQLBaseParameter(parameterName, dbType, sourceColumn));
 
         public new SQLBaseParameter this[int index] => items[index];
@@ -135,8 +131,6 @@ namespace Gupta.SQLBase.Data
         readonly SQLBaseParameterCollection parameters = new SQLBaseParameterCollection();
 
         public SQLBaseCommand() { }
-
-        public SQLBaseCommand(string commandText) { CommandText = commandText; }
 
         public SQLBaseCommand(string commandText, SQLBaseConnection connection) { CommandText = commandText; Connection = connection; }
 
