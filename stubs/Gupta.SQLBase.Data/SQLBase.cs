@@ -171,7 +171,7 @@ namespace Gupta.SQLBase.Data
             {
                 command.CommandText = Translate(CommandText);
                 foreach (SQLBaseParameter p in parameters)
-                    command.Parameters.AddWithValue("@" + p.ParameterName.TrimStart(':'), p.Value ?? DBNull.Value);
+                    command.Parameters.AddWithValue("@" + p.ParameterName, p.Value ?? DBNull.Value);
             }
             try { return execute(command); }
             catch (MySqlException e) { throw new SQLBaseException(e.Message, e); }
