@@ -63,9 +63,11 @@ namespace Parts.Tests
 
         // One statement against the island database through the stand-in, for a test's own
         // set-up, check or restore.
-        public static object Sql(string sql, params object[] values)
+        public static object Sql(string sql, params object[] values) => SqlOn("island", sql, values);
+
+        public static object SqlOn(string database, string sql, params object[] values)
         {
-            using (var conn = new SQLBaseConnection("data source=island"))
+            using (var conn = new SQLBaseConnection("data source=" + database))
             {
                 conn.Open();
                 var cmd = new SQLBaseCommand(sql, conn);

@@ -128,13 +128,7 @@ namespace Parts.Tests
 
             Assert.True(proxy.PlaceOrder(customerId, sessionId, 141.00m));
             Assert.Empty(Rows(proxy.ViewCart(sessionId, out r), r));
-            using (var conn = new SQLBaseConnection("data source=nile"))
-            {
-                conn.Open();
-                var cmd = new SQLBaseCommand("SELECT CONCAT(o.TotalAmount, ' ', SUM(i.Quantity)) FROM Orders o JOIN OrderItems i ON i.OrderID = o.OrderID WHERE o.SessionID = :s GROUP BY o.OrderID", conn);
-                cmd.Parameters.Add(new SQLBaseParameter("s", sessionId));
-                Assert.Equal("148.05 5", cmd.ExecuteScalar());
-            }
+            Assert.Equal("148.05 5", FormDriver.SqlOn("nile", "SELECT CONCAT(o.TotalAmount, ' ', SUM(i.Quantity)) FROM Orders o JOIN OrderItems i ON i.OrderID = o.OrderID WHERE o.SessionID = :p0 GROUP BY o.OrderID", sessionId));
         }
 
         [Fact]
