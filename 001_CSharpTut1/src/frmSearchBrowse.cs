@@ -344,6 +344,8 @@ namespace CSharp_Tut1
 			
 			txtSalary.Clear();
 
+			ds.Clear();
+
 			//Once User pushes 'Clear'
 
 			cmdFind.Enabled = true;

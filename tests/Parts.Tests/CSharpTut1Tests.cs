@@ -48,6 +48,10 @@ namespace Parts.Tests
             Click(form, "cmdClearFields");
             Assert.Equal("", Text(form, "txtEmployeeID") + Text(form, "txtLastName") + Text(form, "txtSalary"));
             Assert.True(Get<System.Windows.Forms.Button>(form, "cmdFind").Enabled);
+            Click(form, "cmdFind");
+            Click(form, "cmdNavigate3");
+            Assert.Equal("105", Text(form, "txtEmployeeID"));
+            Assert.Equal(5, form.BindingContext[Get<System.Data.DataSet>(form, "ds"), "EMPLOYEE"].Count);
             form.Dispose();
         }
 
