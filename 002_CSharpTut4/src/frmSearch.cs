@@ -486,9 +486,8 @@ namespace CSharp_Tut4
 				//form at the right location.
 				//
 				MyCombo.Visible = false;
-				// Width stays 0 until the next Paint sizes it to the cell, so an old width never
-				// shows over a different cell.
-				MyCombo.Width = 0;
+				// Sized to the cell here: Mono's DataGrid raises no Paint event.
+				MyCombo.Width = DataGrid1.GetCurrentCellBounds().Width;
 				MyCombo.Left = DataGrid1.GetCurrentCellBounds().Left;
 				MyCombo.Top = DataGrid1.GetCurrentCellBounds().Top;
 				MyCombo.Text = DataGrid1[DataGrid1.CurrentCell] + "";

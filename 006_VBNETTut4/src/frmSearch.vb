@@ -97,7 +97,7 @@ Partial Public Class frmSearch
             ' clicked on or off the DataGrid control
 
             MyCombo.Visible = False
-            MyCombo.Width = 0
+            MyCombo.Width = DataGrid1.GetCurrentCellBounds.Width
 
             MyCombo.Left = DataGrid1.GetCurrentCellBounds.Left
             MyCombo.Top = DataGrid1.GetCurrentCellBounds.Top
@@ -324,7 +324,7 @@ Partial Public Class frmSearch
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdClose.Click
 
-        Me.Close()
+        Me.Dispose()
 
     End Sub
 

@@ -514,11 +514,10 @@ public class frmSearch: Form
 	}
 
 	private void DataGrid1_CurrentCellChanged(Object sender, EventArgs e) {
-		// The combo is parked at width 0 over the current cell. The Paint handler then widens it
-		// to the cell's width while column 4 stays current.
+		// The combo is sized to the current cell here: Mono's DataGrid raises no Paint event.
 		if (DataGrid1.CurrentCell.ColumnNumber == 4) {
 			MyCombo.Visible=false;
-			MyCombo.Width=0;
+			MyCombo.Width=DataGrid1.GetCurrentCellBounds().Width;
 			MyCombo.Left=DataGrid1.GetCurrentCellBounds().Left;
 			MyCombo.Top=DataGrid1.GetCurrentCellBounds().Top;
 			// Setting Text raises MyCombo_TextChanged, which writes the value back into the same

@@ -51,7 +51,10 @@ namespace Parts.Tests
             try
             {
                 grid.CurrentCell = new DataGridCell(0, 4);
-                Get<ComboBox>(form, "MyCombo").Text = "Yellow";
+                var combo = Get<ComboBox>(form, "MyCombo");
+                Assert.True(combo.Visible);
+                Assert.Equal(grid.GetCellBounds(0, 4).Width, combo.Width);
+                combo.SelectedItem = "Yellow";
                 grid[0, 5] = 7;
                 grid[0, 6] = 30.25m;
                 grid.CurrentCell = new DataGridCell(1, 0);

@@ -24,7 +24,9 @@ Public Class VBNETTut4Tests
         Dim grid = [Get](Of DataGrid)(form, "DataGrid1")
         Try
             grid.CurrentCell = New DataGridCell(0, 4)
-            form.MyCombo.Text = "Yellow"
+            Assert.True(form.MyCombo.Visible)
+            Assert.Equal(grid.GetCellBounds(0, 4).Width, form.MyCombo.Width)
+            form.MyCombo.SelectedItem = "Yellow"
             grid(0, 5) = 7
             grid(0, 6) = 30.25D
             grid.CurrentCell = New DataGridCell(1, 0)
