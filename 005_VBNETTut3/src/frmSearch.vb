@@ -147,7 +147,7 @@ Public Class frmSearch
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        Me.Close()
+        Me.Dispose()
     End Sub
 
 #End Region

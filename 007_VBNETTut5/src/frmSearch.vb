@@ -178,7 +178,7 @@ Public Class frmSearch
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
 
         'This closes the form.
-        Me.Close()
+        Me.Dispose()
 
     End Sub
     'this events occurs when users select a photo to be saved into the database

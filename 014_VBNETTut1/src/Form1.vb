@@ -184,6 +184,6 @@ Public Class Form1
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        Me.Close()
+        Me.Dispose()
     End Sub
 End Class

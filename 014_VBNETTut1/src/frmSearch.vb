@@ -96,7 +96,7 @@ Partial Public Class frmSearch
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        Close()
+        Dispose()
     End Sub
 
 End Class

@@ -33,6 +33,8 @@ Module FormDriver
 
     Sub AssertCloseDisposes(Of T As {Form, New})()
         Dim form As T = Show(Of T)()
+        Click(form, "cmdFind")
+        Click(form, "cmdClearFields")
         Click(form, "cmdClose")
         Assert.True(form.IsDisposed)
     End Sub
