@@ -47,9 +47,10 @@ namespace NileMiddle
             p_userId.Value = userId;
             SQLBaseParameter p_password = new Gupta.SQLBase.Data.SQLBaseParameter("password", DbType.String, "password");
             p_password.Value = password;
+            SQLBaseDataReader r = null;
             try
             {
-                SQLBaseDataReader r = SQLBaseHelper.ExecuteReader(
+                r = SQLBaseHelper.ExecuteReader(
                     this.m_connectionString,
                     CommandType.StoredProcedure,
                     "sp_GetUserParam",
@@ -58,11 +59,14 @@ namespace NileMiddle
                 r.Read();
                 customerId = r.GetInt16(0);
                 sessionId = r.GetInt16(1);
-                r.Close();
             }
             catch (Exception e)
             {
                 NileLog.Log(e.ToString());
+            }
+            finally
+            {
+                if (r != null) r.Close();
             }
             if (sessionId == -1)
             {
@@ -248,9 +252,9 @@ namespace NileMiddle
             out string creditCardExpiration)
         {
             bool bRes = true;
+            SQLBaseDataReader r = null;
             try
             {
-                SQLBaseDataReader r = null;
                 SQLBaseParameter p_customerid = new Gupta.SQLBase.Data.SQLBaseParameter("customerid", DbType.Int16, "customerId");
                 p_customerid.Value = customerId;
 
@@ -273,7 +277,6 @@ namespace NileMiddle
                 creditCardExpiration = r.GetString(9);
                 userName = r.GetString(10);
                 password = r.GetString(11);
-                r.Close();
             }
             catch (Exception e)
             {
@@ -291,6 +294,10 @@ namespace NileMiddle
                 creditCard = "";
                 creditCardExpiration = "";
                 NileLog.Log(e.ToString());
+            }
+            finally
+            {
+                if (r != null) r.Close();
             }
             return bRes;
         }
@@ -387,7 +394,7 @@ namespace NileMiddle
                         CommandType.StoredProcedure,
                         "sp_AddToOrUpdateCart",
                         new SQLBaseParameter("sessionId", sessionId),
-                        new SQLBaseParameter("productId", productId));
+                        new SQLBaseParameter("productId", productId)).Close();
             }
             catch (Exception e)
             {

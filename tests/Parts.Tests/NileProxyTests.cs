@@ -132,6 +132,21 @@ namespace Parts.Tests
         }
 
         [Fact]
+        public void EveryJobStillAnswersAfterManyCartAddsAndFailedLookUps()
+        {
+            var proxy = Proxy();
+            int sessionId = NewSession(proxy, out _);
+            for (int i = 0; i < 101; i++)
+            {
+                Assert.True(proxy.AddToOrUpdateCart(sessionId, 2));
+                Assert.False(proxy.VerifyUser("eve", "wrong", out _, out _));
+                Assert.False(proxy.GetAccountInfo(99999, out _, out _, out _, out _, out _, out _, out _, out _, out _, out _, out _, out _));
+            }
+            Assert.Equal(101, Convert.ToInt32(Rows(proxy.ViewCart(sessionId, out SQLBaseDataReader r), r).Single()[5]));
+            Assert.True(proxy.VerifyUser("eve", "secret", out _, out _));
+        }
+
+        [Fact]
         public void AFailingCallIsLoggedToTheEventLog()
         {
             string folder = Path.Combine(Path.GetTempPath(), "nile-eventlog-" + Guid.NewGuid().ToString("N"));
