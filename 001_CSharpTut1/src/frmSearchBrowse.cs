@@ -295,8 +295,13 @@ namespace CSharp_Tut1
 			catch ( SQLBaseException se )
 			{
 				MessageBox.Show ( se.ErrorMessage ) ;
+				// Nothing was loaded, so there is nothing to bind and Find stays enabled.
+				return ;
 			}
-			sqlCon.Close () ;
+			finally
+			{
+				sqlCon.Close () ;
+			}
 
 			// Bindings are made after Fill because the "EMPLOYEE.<column>" paths must resolve to
 			// an existing table and columns.
@@ -308,11 +313,14 @@ namespace CSharp_Tut1
 		
 		private void cmdNavigate0_Click(object sender, System.EventArgs e)
 		{
+			// Before the first Find there is no EMPLOYEE table to move in.
+			if ( !ds.Tables.Contains ( "EMPLOYEE" ) ) return ;
 			this.BindingContext [ ds, "EMPLOYEE" ].Position = 0 ;
 		}
 
 		private void cmdNavigate1_Click(object sender, System.EventArgs e)
 		{
+			if ( !ds.Tables.Contains ( "EMPLOYEE" ) ) return ;
 			BindingManagerBase  bmb = this.BindingContext [ ds, "EMPLOYEE" ] ;
 			// At the first row, -1 is clamped back to 0, so the form stays on the first record.
 			bmb.Position = bmb.Position - 1 ;
@@ -320,12 +328,14 @@ namespace CSharp_Tut1
 
 		private void cmdNavigate2_Click(object sender, System.EventArgs e)
 		{
+			if ( !ds.Tables.Contains ( "EMPLOYEE" ) ) return ;
 			BindingManagerBase bmb = this.BindingContext [ ds, "EMPLOYEE" ] ;
 			bmb.Position = bmb.Position + 1;
 		}
 
 		private void cmdNavigate3_Click_1(object sender, System.EventArgs e)
 		{
+			if ( !ds.Tables.Contains ( "EMPLOYEE" ) ) return ;
 			BindingManagerBase bmb = this.BindingContext [ ds, "EMPLOYEE" ] ;
 			// Position plus Count always lies past the last row; the binding manager clamps it to
 			// Count - 1, so this lands on the last record.

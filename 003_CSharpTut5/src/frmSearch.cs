@@ -236,7 +236,13 @@ namespace CSharp_Tut5
     {  
       byte[] MyData = null; 
       // The position is used as a row index into the first table, which holds only when EMPLOYEE
-      // is the only table filled and its rows are unsorted. A DBNull in PHOTO1 fails this cast.
+      // is the only table filled and its rows are unsorted. With no rows (after Clear, or an
+      // empty result) or no photo stored, the picture is left empty.
+      if (ds.Tables[0].Rows.Count == 0 || ds.Tables[0].Rows[i]["PHOTO1"] is DBNull) 
+      { 
+        photo.Image = null; 
+        return; 
+      } 
       MyData = (byte[])ds.Tables[0].Rows[i]["PHOTO1"]; 
       MemoryStream ms = new MemoryStream(MyData);  
       photo.Image = Image.FromStream(ms); 
@@ -260,7 +266,7 @@ namespace CSharp_Tut5
       txtFirstName.DataBindings.Add("Text", ds,"EMPLOYEE.FIRST_NAME"); 
       txtEmail.DataBindings.Add("Text", ds,"EMPLOYEE.EMAIL"); 
       txtSalary.DataBindings.Add("Text", ds,"EMPLOYEE.CURRENT_SALARY"); 
-      // This assumes the query returned at least one row; an empty table throws here.
+      // An empty table leaves the picture empty.
       ShowPhoto(0); 
       photo.Visible = true; 
     } 
@@ -279,8 +285,13 @@ namespace CSharp_Tut5
       catch (SQLBaseException SB) 
       { 
         MessageBox.Show(SB.ErrorMessage); 
+        // Nothing was loaded, so there is nothing to bind and Find stays enabled.
+        return; 
       } 
-      Conn.Close(); 
+      finally 
+      { 
+        Conn.Close(); 
+      } 
       CreateDataBindings(); 
       cmdFind.Enabled = false; 
       cmdClearFields.Enabled = true; 
@@ -288,6 +299,8 @@ namespace CSharp_Tut5
     //Event handler for the Navigate Tot the first row  
     private void cmdNavigate0_Click(Object sender, EventArgs e)  
     { 
+      // Before the first Find there is no EMPLOYEE table to move in.
+      if (!ds.Tables.Contains("EMPLOYEE")) return; 
       this.BindingContext[ds,"EMPLOYEE"].Position = 0; 
       // Position is read back after setting it, so the photo follows the clamped row the text
       // boxes show.
@@ -296,6 +309,7 @@ namespace CSharp_Tut5
     //Event handler for the Navigate to the previous row button 
     private void cmdNavigate1_Click(Object sender, EventArgs e) 
     { 
+      if (!ds.Tables.Contains("EMPLOYEE")) return; 
       // At the first row the manager keeps Position at 0 rather than going negative, so this
       // button does nothing there.
       this.BindingContext[ds,"EMPLOYEE"].Position  = this.BindingContext[ds,"EMPLOYEE"].Position - 1; 
@@ -304,12 +318,14 @@ namespace CSharp_Tut5
     //Event handler for the Navigate to the next row button 
     private void cmdNavigate2_Click(object sender, System.EventArgs e) 
     { 
+      if (!ds.Tables.Contains("EMPLOYEE")) return; 
       this.BindingContext[ds,"EMPLOYEE"].Position  =  this.BindingContext[ds,"EMPLOYEE"].Position + 1; 
       ShowPhoto(BindingContext[ds,"EMPLOYEE"].Position); 
     } 
     //Event handler for the Navigate to the last row button 
     private void cmdNavigate3_Click_1(object sender, System.EventArgs e) 
     { 
+      if (!ds.Tables.Contains("EMPLOYEE")) return; 
       // The binding manager clamps Position to the last row, so adding Count always lands there.
       // With 5 rows at position 2, 2 + 5 = 7 is stored as 4.
       this.BindingContext[ds,"EMPLOYEE"].Position  = this.BindingContext[ds,"EMPLOYEE"].Position + this.BindingContext[ds,"EMPLOYEE"].Count; 

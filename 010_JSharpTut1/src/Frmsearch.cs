@@ -392,8 +392,12 @@ namespace JSharp_Tut1
             } //try
             catch (SQLBaseException error) {
                 System.Windows.Forms.MessageBox.Show(error.ErrorMessage);
+                // Nothing was loaded, so there is nothing to bind and Find stays enabled.
+                return;
             }
-            conn.Close();
+            finally {
+                conn.Close();
+            }
             // Rebinding comes after Fill so the bindings point at the table that was just filled.
             this.CreateDataBindings();
             // Find stays disabled until Clear enables it again, so only one of the two buttons is
@@ -404,11 +408,14 @@ namespace JSharp_Tut1
 
         private void cmdNavigate0_Click(Object sender, System.EventArgs e)
         {
+            // Before the first Find there is no EMPLOYEE table to move in.
+            if (!ds.Tables.Contains("EMPLOYEE")) return;
             this.BindingContext[ds, "EMPLOYEE"].Position = 0;
         } //cmdNavigate0_Click
 
         private void cmdNavigate1_Click(Object sender, System.EventArgs e)
         {
+            if (!ds.Tables.Contains("EMPLOYEE")) return;
             // Stops at the first row, so the position never goes below zero.
             if (this.BindingContext[ds, "EMPLOYEE"].Position 
                 > 0)
@@ -421,6 +428,7 @@ namespace JSharp_Tut1
 
         private void cmdNavigate2_Click(Object sender, System.EventArgs e)
         {
+            if (!ds.Tables.Contains("EMPLOYEE")) return;
             // Stops at the last row, which has index Rows.Count - 1; for 5 rows, that is position
             // 4.
             if (this.BindingContext[ds, "EMPLOYEE"].Position 
@@ -434,6 +442,7 @@ namespace JSharp_Tut1
 
         private void cmdNavigate3_Click(Object sender, System.EventArgs e)
         {
+            if (!ds.Tables.Contains("EMPLOYEE")) return;
             this.BindingContext[ds, "EMPLOYEE"]
                 .Position = (ds.Tables["EMPLOYEE"].Rows.Count - 1);
         } //cmdNavigate3_Click
@@ -488,11 +497,18 @@ namespace JSharp_Tut1
 
             // The message appears only when exactly one row changed; if no row matches the ID, no
             // message is shown.
-            if (updatestr.ExecuteNonQuery() == 1) {
-                MessageBox.Show("Record Updated", "Message");
+            // A value the server refuses, such as a salary that is not a number, shows its error.
+            try {
+                if (updatestr.ExecuteNonQuery() == 1) {
+                    MessageBox.Show("Record Updated", "Message");
+                }
             }
-
-            conn.Close();
+            catch (SQLBaseException error) {
+                MessageBox.Show(error.ErrorMessage);
+            }
+            finally {
+                conn.Close();
+            }
         } //cmdSave_Click
     } //frmSearch
 }

@@ -325,13 +325,23 @@ namespace JSharp_Tut5
 
 		/// <summary>
 		/// The photo box is not data-bound, so every navigation has to call this with the current
-		/// position. i must be a valid row index, so calling it on an empty table throws.
+		/// position. With no rows (after Clear, or an empty result) the picture is left empty.
 		/// </summary>
 		private void  ShowPhoto(int i)
 		{
 			byte[] MyData = null;
+			if (ds.Tables["EMPLOYEE"].Rows.Count == 0)
+			{
+				photo.Image = null;
+				return;
+			}
 			DataRow oRow = ds.Tables["EMPLOYEE"].Rows[i];
-			// The cast requires PHOTO1 to hold bytes; a row with a DBNull photo fails here.
+			// An employee without a photo shows an empty picture.
+			if (oRow.IsNull("PHOTO1"))
+			{
+				photo.Image = null;
+				return;
+			}
 			MyData = ((byte[])(oRow["PHOTO1", DataRowVersion.Current]));
 			MemoryStream stream = new MemoryStream(MyData);
 
@@ -391,9 +401,14 @@ namespace JSharp_Tut5
 			catch (SQLBaseException exp)
 			{
 				MessageBox.Show(exp.ErrorMessage);
+				// Nothing was loaded, so there is nothing to bind and Find stays enabled.
+				return;
 			}
-			//Close the database
-			DBConn.Close();
+			finally
+			{
+				//Close the database
+				DBConn.Close();
+			}
 
 			//Create data links between screen controls and underlying dataset
 			SearchForm.CreateDataBindings();
@@ -405,6 +420,8 @@ namespace JSharp_Tut5
 
 		private void  cmdNavigate0_Click(System.Object sender, System.EventArgs e)
 		{
+			// Before the first Find there is no EMPLOYEE table to move in.
+			if (!ds.Tables.Contains("EMPLOYEE")) return;
 			frmSearch SearchForm = this;
 			//WinForms architecture features a BindingContext, which is a container that manages a collection of bindings(converage of datasource and control).
 			//The Position property contains a value, which is the mechanism for retrieving the row from a DataSource that is currently bound to controls.
@@ -417,6 +434,7 @@ namespace JSharp_Tut5
 
 		private void  cmdNavigate1_Click(System.Object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("EMPLOYEE")) return;
 			frmSearch SearchForm = this;
 			// On the first row the position stays at 0 and the same photo is shown again.
 			if (BindingContext[ds, "EMPLOYEE"].Position > 0)
@@ -428,6 +446,7 @@ namespace JSharp_Tut5
 
 		private void  cmdNavigate2_Click(System.Object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("EMPLOYEE")) return;
 			frmSearch SearchForm = this;
 			// The last index is Count - 1. On the last row the position does not move.
 			if (BindingContext[ds, "EMPLOYEE"].Position < ds.Tables["EMPLOYEE"].Rows.Count - 1)
@@ -439,6 +458,7 @@ namespace JSharp_Tut5
 
 		private void  cmdNavigate3_Click(System.Object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("EMPLOYEE")) return;
 			frmSearch SearchForm = this;
 			BindingContext[ds, "EMPLOYEE"].Position = ds.Tables["EMPLOYEE"].Rows.Count - 1;
 			SearchForm.ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);

@@ -56,6 +56,14 @@ namespace Parts.Tests
         }
 
         [Fact]
+        public void MovesBeforeFindAndAFailedFindLeaveTheFormUsable()
+        {
+            var form = FindAfterMovesAndAFailedFind<frmSearch>("EMPLOYEE");
+            Assert.Equal("101", Text(form, "txtEmployeeID"));
+            form.Dispose();
+        }
+
+        [Fact]
         public void CloseDisposesTheForm() => AssertCloseDisposes<frmSearch>();
     }
 }

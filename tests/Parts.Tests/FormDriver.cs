@@ -39,6 +39,20 @@ namespace Parts.Tests
             Assert.True(form.IsDisposed);
         }
 
+        // Moves before the first Find, then a Find whose query fails on the server: neither
+        // throws, the error is shown and Find stays enabled. Returns the form after a Find that
+        // works.
+        public static T FindAfterMovesAndAFailedFind<T>(string table) where T : Form, new()
+        {
+            var form = Show<T>();
+            Click(form, "cmdNavigate2");
+            Click(form, "cmdNavigate3");
+            Assert.NotNull(WithoutTable(table, () => Message(() => Click(form, "cmdFind"))));
+            Assert.True(Get<Button>(form, "cmdFind").Enabled);
+            Click(form, "cmdFind");
+            return form;
+        }
+
         // Runs the action and returns the text of the message box it shows (null when none),
         // closing the box as a user would.
         public static string Message(Action action)
@@ -64,6 +78,15 @@ namespace Parts.Tests
         // One statement against the island database through the stand-in, for a test's own
         // set-up, check or restore.
         public static object Sql(string sql, params object[] values) => SqlOn("island", sql, values);
+
+        // Runs the action while the named table is away, so that a query on it fails on the
+        // server, and returns what the action returns.
+        public static TResult WithoutTable<TResult>(string table, Func<TResult> action)
+        {
+            Sql("RENAME TABLE " + table + " TO " + table + "_AWAY");
+            try { return action(); }
+            finally { Sql("RENAME TABLE " + table + "_AWAY TO " + table); }
+        }
 
         public static object SqlOn(string database, string sql, params object[] values)
         {

@@ -68,6 +68,24 @@ namespace Parts.Tests
         }
 
         [Fact]
+        public void MovesBeforeFindAndAFailedFindLeaveTheFormUsable()
+        {
+            var form = FindAfterMovesAndAFailedFind<frmSearch>("EMPLOYEE");
+            Assert.Equal("101", Text(form, "txtEmployeeID"));
+            form.Dispose();
+        }
+
+        [Fact]
+        public void ASaveThatFailsShowsTheErrorAndChangesNothing()
+        {
+            var form = Find("Jones");
+            Get<TextBox>(form, "txtSalary").Text = "many";
+            Assert.Contains("CURRENT_SALARY", Message(() => Click(form, "cmdSave")));
+            Assert.Equal("48500.00", Sql("SELECT CURRENT_SALARY FROM EMPLOYEE WHERE EMPLOYEE_ID = 103").ToString());
+            form.Dispose();
+        }
+
+        [Fact]
         public void ClearEmptiesTheBoxesAndEnablesFind()
         {
             var form = Find("Jones");

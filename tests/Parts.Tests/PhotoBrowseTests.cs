@@ -89,6 +89,39 @@ namespace Parts.Tests
             form.Dispose();
         }
 
+        [Fact]
+        public void MovesBeforeFindOrAfterClearAndAFailedFindLeaveTheFormUsable()
+        {
+            var form = FindAfterMovesAndAFailedFind<T>("EMPLOYEE");
+            Click(form, "cmdClearFields");
+            foreach (string move in new[] { "cmdNavigate0", "cmdNavigate1", "cmdNavigate2", "cmdNavigate3" })
+                Click(form, move);
+            Assert.Equal("", Text(form, "txtEmployeeID"));
+            form.Dispose();
+        }
+
+        [Fact]
+        public void AnEmployeeWithoutPhotoShowsAnEmptyPicture()
+        {
+            object before = Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 101");
+            Sql("UPDATE EMPLOYEE SET PHOTO1 = NULL WHERE EMPLOYEE_ID = 101");
+            var form = Show<T>();
+            try
+            {
+                Click(form, "cmdFind");
+                Assert.Null(Get<PictureBox>(form, "photo").Image);
+                Click(form, "cmdNavigate2");
+                Assert.Equal(Color.FromArgb(0, 160, 0).ToArgb(), Photo(form).ToArgb());
+                Click(form, "cmdNavigate0");
+                Assert.Null(Get<PictureBox>(form, "photo").Image);
+            }
+            finally
+            {
+                Sql("UPDATE EMPLOYEE SET PHOTO1 = :p0 WHERE EMPLOYEE_ID = 101", before);
+                form.Dispose();
+            }
+        }
+
         static int BindingCount(Form form) => form.BindingContext[Get<System.Data.DataSet>(form, "ds"), "EMPLOYEE"].Count;
 
         [Fact]
