@@ -469,9 +469,9 @@ namespace CSharp_Tut4
 				{
 					SendKeys.Send("*");
 				}
+				//put the value from the combobox into the datagrid field
+				DataGrid1[DataGrid1.CurrentCell] = MyCombo.Text;
 			}
-			//put the value from the combobox into the datagrid field
-			DataGrid1[DataGrid1.CurrentCell] = MyCombo.Text;
 
 		}
 
@@ -618,12 +618,13 @@ namespace CSharp_Tut4
 			updateString = "UPDATE INVOICE_ITEM SET COLOR=:sColor, QUANTITY=:sQuantity, ITEM_PRICE=:sItemPrice WHERE INVOICE_NO=:sInv and ITEM_NO=:sItemNo";
 			myAdaptor.UpdateCommand = new SQLBaseCommand(updateString, myConnection);
 			// Each parameter takes its value from the named column of the changed row; INVOICE_NO
-			// and ITEM_NO pick the row in the WHERE clause.
+			// and ITEM_NO pick the row in the WHERE clause by their values as loaded, so an edited
+			// key cell still updates the row it came from.
 			myAdaptor.UpdateCommand.Parameters.Add("sColor", DbType.String, "COLOR");
 			myAdaptor.UpdateCommand.Parameters.Add("sQuantity", DbType.String, "QUANTITY");
 			myAdaptor.UpdateCommand.Parameters.Add("sItemPrice", DbType.String, "ITEM_PRICE");
-			myAdaptor.UpdateCommand.Parameters.Add("sInv", DbType.String, "INVOICE_NO");
-			myAdaptor.UpdateCommand.Parameters.Add("sItemNo", DbType.String, "ITEM_NO");
+			myAdaptor.UpdateCommand.Parameters.Add("sInv", DbType.String, "INVOICE_NO").SourceVersion = DataRowVersion.Original;
+			myAdaptor.UpdateCommand.Parameters.Add("sItemNo", DbType.String, "ITEM_NO").SourceVersion = DataRowVersion.Original;
 			//
 			//and the table mapping
 			//
@@ -640,6 +641,8 @@ namespace CSharp_Tut4
 
 			myAdaptor.MissingSchemaAction = MissingSchemaAction.AddWithKey;
 			myAdaptor.Fill(myDataSet, "Invoice_Item");
+			// The rows stay in myDataSet; Save's Update opens the connection again for itself.
+			myConnection.Close();
 
 			//assign the datasource of the DataGrid1 control to the table
 			//into the newly created DataSet
@@ -663,6 +666,8 @@ namespace CSharp_Tut4
 		private void cmdNavigate0_Click(object sender, System.EventArgs e)
 		{
 
+			// Before the first Find there is no INVOICE table to move in.
+			if (!ds.Tables.Contains("INVOICE")) return;
 			this.BindingContext[ds, "INVOICE"].Position = 0;
 			// Runs after the move so the reload uses the invoice number the binding has just
 			// pushed into txtInvoiceNo.
@@ -673,6 +678,7 @@ namespace CSharp_Tut4
 		private void cmdNavigate1_Click(object sender, System.EventArgs e)
 		{
 
+			if (!ds.Tables.Contains("INVOICE")) return;
 			// On the first row the currency manager keeps Position at 0, so the same invoice's
 			// items are simply reloaded.
 			this.BindingContext[ds, "INVOICE"].Position += -1;
@@ -683,6 +689,7 @@ namespace CSharp_Tut4
 		private void cmdNavigate2_Click(object sender, System.EventArgs e)
 		{
 
+			if (!ds.Tables.Contains("INVOICE")) return;
 			this.BindingContext[ds, "INVOICE"].Position += 1;
 			CreateInvoiceSet();
 
@@ -691,6 +698,7 @@ namespace CSharp_Tut4
 		private void cmdNavigate3_Click(object sender, System.EventArgs e)
 		{
 
+			if (!ds.Tables.Contains("INVOICE")) return;
 			// Position overshoots the last row here; the currency manager clamps it to Count - 1,
 			// so this lands on the last invoice.
 			this.BindingContext[ds, "INVOICE"].Position += this.BindingContext[ds, "INVOICE"].Count;
@@ -726,11 +734,11 @@ namespace CSharp_Tut4
 			//
 			// this code will update the changes to the database.
 			//
-			if (myDataSet.HasChanges())
+			if (myDataSet.HasChanges(DataRowState.Modified))
 			{
 				dstemp = new DataSet();
 				// Only modified rows are sent; added or deleted grid rows are left out, matching
-				// the single UpdateCommand set up in CreateInvoiceSet.
+				// the single UpdateCommand set up in CreateInvoiceSet, and alone save nothing.
 				dstemp = myDataSet.GetChanges(DataRowState.Modified);
 				myAdaptor.Update(dstemp, "Invoice_Item");
 				MessageBox.Show("Records Updated", "Message");

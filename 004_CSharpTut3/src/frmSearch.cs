@@ -479,12 +479,15 @@ namespace CSharp_Tut3
 
 		private void cmdNavigate0_Click(object sender, System.EventArgs e)
 		{
+			// Before the first Find there is no INVOICE table to move in.
+			if (!ds.Tables.Contains("INVOICE")) return;
 			BindingContext[ds,"INVOICE"].Position = 0;
 			CreateInvoiceSet();
 		}
 
 		private void cmdNavigate1_Click(object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("INVOICE")) return;
 			// The currency manager clamps Position, so stepping back from row 0 stays at 0.
 			BindingContext[ds,"INVOICE"].Position -= 1;
 			CreateInvoiceSet();
@@ -492,12 +495,14 @@ namespace CSharp_Tut3
 
 		private void cmdNavigate2_Click(object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("INVOICE")) return;
 			BindingContext[ds,"INVOICE"].Position +=1;
 			CreateInvoiceSet();
 		}
 
 		private void cmdNavigate3_Click(object sender, System.EventArgs e)
 		{
+			if (!ds.Tables.Contains("INVOICE")) return;
 			// Adding Count overshoots the end and clamping lands on the last row. For example, 5
 			// rows from position 1 gives 6, stored as 4.
 			BindingContext[ds,"INVOICE"].Position += BindingContext[ds,"INVOICE"].Count;

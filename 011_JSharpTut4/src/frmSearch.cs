@@ -404,17 +404,18 @@ public class frmSearch: Form
 		updateCmd.Parameters.Add("sColor", DbType.String, "COLOR");
 		updateCmd.Parameters.Add("sQuantity", DbType.String, "QUANTITY");
 		updateCmd.Parameters.Add("sItemPrice", DbType.String, "ITEM_PRICE");
-		// With the default Current source version, the WHERE keys use the row's current values.
-		// Editing INVOICE_NO or ITEM_NO in the grid would therefore aim the update at a different
-		// row.
-		updateCmd.Parameters.Add("sInv", DbType.String, "INVOICE_NO");
-		updateCmd.Parameters.Add("sItemNo", DbType.String, "ITEM_NO");
+		// The WHERE keys use the row's original values, so editing INVOICE_NO or ITEM_NO in the
+		// grid still updates the row as it was loaded.
+		updateCmd.Parameters.Add("sInv", DbType.String, "INVOICE_NO").SourceVersion = DataRowVersion.Original;
+		updateCmd.Parameters.Add("sItemNo", DbType.String, "ITEM_NO").SourceVersion = DataRowVersion.Original;
 		myAdaptor.TableMappings.Add("Table", "Invoice_Item");
 		myDataSet = new DataSet();
 		// Loading the schema first gives the table its primary key before the rows arrive.
 		myAdaptor.FillSchema(myDataSet, SchemaType.Source, "Invoice_Item");
 		myAdaptor.MissingSchemaAction = MissingSchemaAction.AddWithKey;
 		myAdaptor.Fill(myDataSet, "Invoice_Item");
+		// The rows stay in myDataSet; Save's Update opens the connection again for itself.
+		conn.Close();
 		DataGrid1.DataSource=myDataSet.Tables["Invoice_Item"];
 	}
 
@@ -428,11 +429,14 @@ public class frmSearch: Form
 
 
 	private void cmdNavigate0_Click(Object sender, EventArgs e) {
+		// Before the first Find there is no INVOICE table to move in.
+		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
 		BindingContext[ds, "INVOICE"].Position = 0;
 		CreateInvoiceSet();
 	}
 
 	private void cmdNavigate1_Click(Object sender, EventArgs e) {
+		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
 		// Previous stops at the first row, position 0.
 		if (BindingContext[ds, "INVOICE"].Position > 0)
 			BindingContext[ds, "INVOICE"].Position = BindingContext[ds, "INVOICE"].Position - 1;
@@ -440,6 +444,7 @@ public class frmSearch: Form
 	}
 
 	private void cmdNavigate2_Click(Object sender, EventArgs e) {
+		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
 		// Next stops at the last row. With 5 invoices, position 4 stays at 4.
 		if (BindingContext[ds, "INVOICE"].Position < (int)ds.Tables["INVOICE"].Rows.Count - 1)
 			BindingContext[ds, "INVOICE"].Position = BindingContext[ds, "INVOICE"].Position + 1;
@@ -447,6 +452,7 @@ public class frmSearch: Form
 	}
 
 	private void cmdNavigate3_Click(Object sender, EventArgs e) {
+		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
 		BindingContext[ds, "INVOICE"].Position = (int)ds.Tables["INVOICE"].Rows.Count - 1;
 		CreateInvoiceSet();
 	}
@@ -504,7 +510,7 @@ public class frmSearch: Form
 	private void MyCombo_TextChanged(Object sender, EventArgs e) {
 		if (DataGrid1.CurrentCell.ColumnNumber == 4) {
 			MyCombo.Visible=false;
-			if ((DataGrid1.CurrentCell + "")=="") {
+			if ((DataGrid1[DataGrid1.CurrentCell] + "")=="") {
 				SendKeys.Send("*");
 			}
 			;
@@ -535,7 +541,7 @@ public class frmSearch: Form
 	private void DataGrid1_TextChanged(Object sender, EventArgs e) {
 		if (DataGrid1.CurrentCell.ColumnNumber == 4) {
 			MyCombo.Visible=false;
-			if ((DataGrid1.CurrentCell + "")=="") {
+			if ((DataGrid1[DataGrid1.CurrentCell] + "")=="") {
 				SendKeys.Send("*");
 			}
 			;

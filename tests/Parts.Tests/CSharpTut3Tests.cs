@@ -39,6 +39,17 @@ namespace Parts.Tests
         }
 
         [Fact]
+        public void MovesBeforeFindDoNothing()
+        {
+            var form = Show<frmSearch>();
+            Click(form, "cmdNavigate2");
+            Click(form, "cmdNavigate3");
+            Click(form, "cmdFind");
+            Assert.Equal("1001", Text(form, "txtInvoiceNo"));
+            form.Dispose();
+        }
+
+        [Fact]
         public void ClearEmptiesTheBoxesAndHidesTheGrid()
         {
             var form = Show<frmSearch>();

@@ -1,5 +1,6 @@
 using System.Data;
 using System.Windows.Forms;
+using Gupta.SQLBase.Data;
 using Xunit;
 using static Parts.Tests.FormDriver;
 
@@ -65,6 +66,45 @@ namespace Parts.Tests
             finally
             {
                 Sql("UPDATE INVOICE_ITEM SET COLOR = 'Blue', QUANTITY = 10, ITEM_PRICE = 25.50 WHERE INVOICE_NO = 1001 AND ITEM_NO = 1");
+                form.Dispose();
+            }
+        }
+
+        [Fact]
+        public void MovesBeforeFindDoNothingAndEachItemLoadClosesItsConnection()
+        {
+            var form = Show<T>();
+            Click(form, "cmdNavigate2");
+            Click(form, "cmdNavigate3");
+            Click(form, "cmdFind");
+            Assert.Equal(ConnectionState.Closed, Get<SQLBaseDataAdapter>(form, "myAdaptor").SelectCommand.Connection.State);
+            Click(form, "cmdNavigate2");
+            Assert.Equal("1002", Text(form, "txtInvoiceNo"));
+            Assert.Equal(ConnectionState.Closed, Get<SQLBaseDataAdapter>(form, "myAdaptor").SelectCommand.Connection.State);
+            form.Dispose();
+        }
+
+        [Fact]
+        public void SaveWritesTheItemAsLoadedAndNothingForAnAddedRowAlone()
+        {
+            var form = Show<T>();
+            Click(form, "cmdFind");
+            var grid = Get<DataGrid>(form, "DataGrid1");
+            try
+            {
+                grid[0, 1] = 9;
+                grid[0, 5] = 7;
+                grid.CurrentCell = new DataGridCell(1, 0);
+                Assert.Equal("Records Updated", Message(() => Click(form, "cmdSave")));
+                Assert.Equal("7", Sql("SELECT QUANTITY FROM INVOICE_ITEM WHERE INVOICE_NO = 1001 AND ITEM_NO = 1").ToString());
+                Click(form, "cmdNavigate2");
+                ((DataTable)grid.DataSource).Rows.Add(1002, 4, 13, "Cap", "Red", 1, 9.75m);
+                Assert.Null(Message(() => Click(form, "cmdSave")));
+                Assert.Equal("3", Sql("SELECT COUNT(*) FROM INVOICE_ITEM WHERE INVOICE_NO = 1002").ToString());
+            }
+            finally
+            {
+                Sql("UPDATE INVOICE_ITEM SET QUANTITY = 10 WHERE INVOICE_NO = 1001 AND ITEM_NO = 1");
                 form.Dispose();
             }
         }
