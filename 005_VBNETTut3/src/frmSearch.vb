@@ -68,8 +68,11 @@ Public Class frmSearch
         adaptor = New Gupta.SQLBase.Data.SQLBaseDataAdapter(com)
         ds = New DataSet()
         ' The bindings and navigation look this table up as "INVOICE"; the DataSet finds it in any case.
-        adaptor.Fill(ds, "Invoice")
-        conn.Close()
+        Try
+            adaptor.Fill(ds, "Invoice")
+        Finally
+            conn.Close()
+        End Try
 
         cmdClearFields.Enabled = True
         cmdFind.Enabled = False
@@ -96,9 +99,12 @@ Public Class frmSearch
         adaptor = New Gupta.SQLBase.Data.SQLBaseDataAdapter(com)
         adaptor.TableMappings.Add("Table", "Invoice_Item")
         myDataSet = New DataSet()
-        adaptor.Fill(myDataSet, "Invoice_Item")
-        DataGrid1.DataSource = myDataSet.Tables("Invoice_Item")
-        conn.Close()
+        Try
+            adaptor.Fill(myDataSet, "Invoice_Item")
+            DataGrid1.DataSource = myDataSet.Tables("Invoice_Item")
+        Finally
+            conn.Close()
+        End Try
     End Function
 
     Private Sub cmdFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFind.Click
@@ -110,23 +116,28 @@ Public Class frmSearch
     End Sub
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
+        ' Before the first Find there is no INVOICE table to move in.
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' Each move reloads the line items for the invoice number now shown.
         Me.BindingContext(ds, "INVOICE").Position = 0
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' The position is clamped to the row range, so Previous on the first row stays there.
         Me.BindingContext(ds, "INVOICE").Position -= 1
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         Me.BindingContext(ds, "INVOICE").Position += 1
         CreateInvoiceSet()
     End Sub
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' Adding Count goes past the end and is clamped to the last row.
         Me.BindingContext(ds, "INVOICE").Position += Me.BindingContext(ds, "INVOICE").Count
         CreateInvoiceSet()

@@ -229,12 +229,13 @@ Partial Public Class frmSearch
             DbType.String, "QUANTITY")
         myAdaptor.UpdateCommand.Parameters.Add("sItemPrice", _
             DbType.String, "ITEM_PRICE")
-        ' INVOICE_NO and ITEM_NO identify the row in the WHERE clause, while the other three
+        ' INVOICE_NO and ITEM_NO identify the row in the WHERE clause by their values as loaded,
+        ' so an edited key cell still updates the row it came from, while the other three
         ' parameters carry the edited values from the same row.
         myAdaptor.UpdateCommand.Parameters.Add("sInv", _
-            DbType.String, "INVOICE_NO")
+            DbType.String, "INVOICE_NO").SourceVersion = DataRowVersion.Original
         myAdaptor.UpdateCommand.Parameters.Add("sItemNo", _
-        DbType.String, "ITEM_NO")
+        DbType.String, "ITEM_NO").SourceVersion = DataRowVersion.Original
 
         myAdaptor.TableMappings.Add("Table", _
              "Invoice_Item")
@@ -252,6 +253,8 @@ Partial Public Class frmSearch
 
         ' Filling after FillSchema keeps the source column types and the key.
         myAdaptor.Fill(myDataSet, "Invoice_Item")
+        ' The rows stay in myDataSet; Save's Update opens the connection again for itself.
+        conn.Close()
         ' Rebinding to a fresh table on every navigation drops any edits not yet saved.
         DataGrid1.DataSource = myDataSet.Tables("Invoice_Item")
 
@@ -269,6 +272,8 @@ Partial Public Class frmSearch
     End Sub
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdNavigate0.Click
+        ' Before the first Find there is no INVOICE table to move in.
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' Moving the position updates txtInvoiceNo through its binding, and CreateInvoiceSet reads
         ' that text, so the move must come first.
         BindingContext(ds, "INVOICE").Position = 0
@@ -278,6 +283,7 @@ Partial Public Class frmSearch
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdNavigate1.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' At the first row this stays at 0, just as the next button stays put on the last row. The
         ' items are reloaded either way.
         BindingContext(ds, "INVOICE").Position -= 1
@@ -287,6 +293,7 @@ Partial Public Class frmSearch
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdNavigate2.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         BindingContext(ds, "INVOICE").Position += 1
         'Note that you must click the find button to display data.
         CreateInvoiceSet()
@@ -294,6 +301,7 @@ Partial Public Class frmSearch
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles cmdNavigate3.Click
+        If Not ds.Tables.Contains("INVOICE") Then Exit Sub
         ' The Position setter clamps to the last row, so adding Count always lands there. For
         ' example, with 10 invoices at position 3, the value 13 becomes 9.
         BindingContext(ds, "INVOICE").Position += BindingContext(ds, "INVOICE").Count
@@ -330,8 +338,9 @@ Partial Public Class frmSearch
 
     Public Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Dim thisDataSet As DataSet
-        If myDataSet.HasChanges() Then
-            ' Only modified rows are sent, and the adaptor has no insert or delete command.
+        If myDataSet.HasChanges(DataRowState.Modified) Then
+            ' Only modified rows are sent, and the adaptor has no insert or delete command, so
+            ' added or deleted rows alone save nothing.
             thisDataSet = myDataSet.GetChanges(DataRowState.Modified)
             myAdaptor.Update(thisDataSet, "Invoice_Item")
             MessageBox.Show("Records Updated", "Message")

@@ -30,8 +30,8 @@ Public Class frmSearch
         Dim BLOBData() As Byte
         Dim mstream As System.IO.MemoryStream
 
-        'An employee without a photo shows an empty picture box.
-        If IsDBNull(ds.Tables(0).Rows(CType(i, Integer))("PHOTO1")) Then
+        'An employee without a photo, or an empty result, shows an empty picture box.
+        If ds.Tables(0).Rows.Count = 0 OrElse IsDBNull(ds.Tables(0).Rows(CType(i, Integer))("PHOTO1")) Then
             photo.Image = Nothing
             Exit Function
         End If
@@ -128,6 +128,8 @@ Public Class frmSearch
     End Sub
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
+        ' Before the first Find there is no EMPLOYEE table to move in.
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
 
         'Navigate to the first record in the recordset and display the photo.
         Me.BindingContext(ds, "EMPLOYEE").Position = 0
@@ -135,6 +137,7 @@ Public Class frmSearch
 
     End Sub
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
 
         'Navigate to the previous record in the result set and display the photo.
         Me.BindingContext(ds, "EMPLOYEE").Position -= 1
@@ -144,6 +147,7 @@ Public Class frmSearch
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
 
         'Navigate to the next record in the result set and display the photo.
         Me.BindingContext(ds, "EMPLOYEE").Position += 1
@@ -153,6 +157,7 @@ Public Class frmSearch
     End Sub
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
 
         'Navigate to the last record in the result set and display the photo.
         Me.BindingContext(ds, "EMPLOYEE").Position += Me.BindingContext(ds, "Employee").Count
@@ -190,7 +195,8 @@ Public Class frmSearch
             .DialogTitle = "Open Image File...."
             .Filter = "Image Files (*.gif; *.bmp)| *.gif;*.bmp"
             ' With CancelError set, choosing Cancel raises an error. On Error sends it to
-            ' ErrHandler, which ends the sub without saving.
+            ' ErrHandler, which ends the sub without saving; any other error sent there, from
+            ' reading the file or from the database, means the save failed.
             .CancelError = True
             Do
                 .CancelError = True
@@ -208,6 +214,7 @@ Public Class frmSearch
             End If
         End With
 ErrHandler:
+        If Err.Number <> 0 And Err.Number <> 32755 Then MessageBox.Show("Save was unsuccessful", "Error Message")
     End Sub
 
     'This routine stores a photo contained in the selected file into the
@@ -239,11 +246,15 @@ ErrHandler:
         comm.Parameters.Add("sEmployeeID", DbType.String, "EMPLOYEE_ID").Value = txtEmployeeID.Text
         ' Any non-zero count of updated rows counts as success. If no row has that ID, no message
         ' is shown.
-        If comm.ExecuteNonQuery Then
+        Try
+            If comm.ExecuteNonQuery Then
+                MessageBox.Show("Image Updated", "Message")
+                Return True
+            End If
+        Finally
+            ' Both are released whether the update worked, matched no row or failed.
             conn.Close()
-            MessageBox.Show("Image Updated", "Message")
-            Return True
-
-        End If
+            mystreamreader.Close()
+        End Try
     End Function
 End Class

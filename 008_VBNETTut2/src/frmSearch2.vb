@@ -71,11 +71,13 @@ Public Class frmSearch2
         ' A new DataSet replaces the old one on every search, so the existing bindings point at a
         ' stale object until CreateDataBindings runs again.
         ds = New DataSet()
-        adaptor.Fill(ds, "EMPLOYEE")
-
-        ' The DataSet keeps the rows after the connection closes, so navigation needs no open
-        ' connection.
-        conn.Close()  ' Don't forget! 
+        Try
+            adaptor.Fill(ds, "EMPLOYEE")
+        Finally
+            ' The DataSet keeps the rows after the connection closes, so navigation needs no open
+            ' connection.
+            conn.Close()  ' Don't forget! 
+        End Try
 
         ' Create data bindings to bind textboxes with controls.
         CreateDataBindings()
@@ -87,16 +89,20 @@ Public Class frmSearch2
     End Sub
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
+        ' Before the first Find there is no EMPLOYEE table to move in.
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' Move to first record in dataset
         Me.BindingContext(ds, "EMPLOYEE").Position = 0
     End Sub
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' Move to previous record in dataset
         Me.BindingContext(ds, "EMPLOYEE").Position -= 1
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' Move to next record in dataset
         Me.BindingContext(ds, "EMPLOYEE").Position += 1
     End Sub
@@ -106,6 +112,7 @@ Public Class frmSearch2
     ''' Count always lands on the last record.
     ''' </summary>
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' Move to last record in dataset
         Me.BindingContext(ds, "EMPLOYEE").Position += Me.BindingContext(ds, "Employee").Count
     End Sub
@@ -152,12 +159,17 @@ Public Class frmSearch2
         cmd.Parameters.Add("sEmployeeID", DbType.String, "EMPLOYEE_ID").Value = txtEmployeeID.Text
 
         ' ExecuteNonQuery returns the number of rows changed. Zero means no row matched the
-        ' EMPLOYEE_ID, and no message is shown.
-        If Not (cmd.ExecuteNonQuery() = 0) Then
-            MessageBox.Show("Record Updated", "Message")
-        End If
-
-        conn.Close()
+        ' EMPLOYEE_ID, and no message is shown. A value the server refuses, such as a salary that
+        ' is not a number, shows its error.
+        Try
+            If Not (cmd.ExecuteNonQuery() = 0) Then
+                MessageBox.Show("Record Updated", "Message")
+            End If
+        Catch se As SQLBaseException
+            MessageBox.Show(se.ErrorMessage)
+        Finally
+            conn.Close()
+        End Try
 
     End Sub
 

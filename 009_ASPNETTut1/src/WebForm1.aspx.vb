@@ -57,7 +57,9 @@ Public Class WebForm1
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' put user code to initialize the page here
-        If Not (IsPostBack) Then
+        ' A post back whose session has ended (it timed out, or the application restarted) has
+        ' no invoices left, so they are loaded again as on the first request.
+        If Not (IsPostBack) OrElse Session("dsCustomers") Is Nothing Then
             CreateCustomerSet()
             BindNewRow()
         End If
@@ -116,13 +118,16 @@ Public Class WebForm1
         adaptor.TableMappings.Add("Table", "Invoice_Item")
 
         myDataSet = New DataSet
-        adaptor.Fill(myDataSet, "Invoice_Item")
-        ' DATAGRID,  BOUND TO myDataSet
-        ' EACH RECORD WILL BECOME A ROW
-        DataGrid1.DataSource = myDataSet.Tables("Invoice_Item")
-        ' REMEMBER THE DATASET FOR LATER
-        Session("dsInvoices") = myDataSet
-        conn.Close()
+        Try
+            adaptor.Fill(myDataSet, "Invoice_Item")
+            ' DATAGRID,  BOUND TO myDataSet
+            ' EACH RECORD WILL BECOME A ROW
+            DataGrid1.DataSource = myDataSet.Tables("Invoice_Item")
+            ' REMEMBER THE DATASET FOR LATER
+            Session("dsInvoices") = myDataSet
+        Finally
+            conn.Close()
+        End Try
     End Function
 
     Private Sub BindNewRow()

@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.IO
 Imports Gupta.SQLBase.Data
 
@@ -30,8 +31,8 @@ Public Class Form1
 
     Sub cmdFind_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFind.Click
 
-        ' Create a new connection to the database
-        conn = New SQLBaseConnection("data source=island; uid = sysadm; pwd= sysadm ")
+        ' Create a new connection to the database, as the application's settings name it
+        conn = New SQLBaseConnection(ConfigurationManager.AppSettings("connectionString"))
         ' Open the connection
         conn.Open()
 
@@ -45,9 +46,12 @@ Public Class Form1
         ' Create a new data set
         ds = New DataSet()
         ' Fill the data set
-        adaptor.Fill(ds, "Employee")
-        ' Close the connection to the database.
-        conn.Close()
+        Try
+            adaptor.Fill(ds, "Employee")
+        Finally
+            ' Close the connection to the database.
+            conn.Close()
+        End Try
 
         ' Set the controls on the form.
         cmdClearFields.Enabled = True
@@ -61,6 +65,8 @@ Public Class Form1
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
 
+        ' Before the first Find there is no Employee table to move in.
+        If Not ds.Tables.Contains("Employee") Then Exit Sub
         BindingContext.Item(ds, "Employee").Position = 0
         ' The photo is not data-bound, so it is redrawn from the current position after every
         ' move.
@@ -70,6 +76,7 @@ Public Class Form1
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
 
+        If Not ds.Tables.Contains("Employee") Then Exit Sub
         BindingContext.Item(ds, "Employee").Position -= 1
         ShowPhoto(BindingContext.Item(ds, "Employee").Position)
 
@@ -77,6 +84,7 @@ Public Class Form1
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
 
+        If Not ds.Tables.Contains("Employee") Then Exit Sub
         BindingContext.Item(ds, "Employee").Position += 1
         ShowPhoto(BindingContext.Item(ds, "Employee").Position)
 
@@ -84,6 +92,7 @@ Public Class Form1
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
 
+        If Not ds.Tables.Contains("Employee") Then Exit Sub
         ' The CurrencyManager clamps Position to the last row, so Position plus Count always lands
         ' on the last record.
         BindingContext.Item(ds, "Employee").Position = _
@@ -123,16 +132,21 @@ Public Class Form1
         txtEmail.DataBindings.Add(New Binding("Text", ds, "Employee.EMAIL"))
         txtSalary.DataBindings.Add(New Binding("Text", ds, "Employee.CURRENT_SALARY"))
 
-        ' New bindings start at row 0. An empty result makes Rows(0) throw here.
+        ' New bindings start at row 0. An empty result leaves the picture empty.
         ShowPhoto(0)
 
     End Sub
 
     ''' <summary>
-    ''' Shows the PHOTO1 bytes of row i of the only table. A row whose PHOTO1 is DBNull cannot
-    ''' convert to Byte().
+    ''' Shows the PHOTO1 bytes of row i of the only table. A row whose PHOTO1 is DBNull, or an
+    ''' empty table, shows an empty picture.
     ''' </summary>
     Function ShowPhoto(ByVal i)
+
+        If ds.Tables(0).Rows.Count = 0 OrElse IsDBNull(ds.Tables(0).Rows(i)("PHOTO1")) Then
+            photo.Image = Nothing
+            Exit Function
+        End If
 
         Dim PhotoData As Byte() = ds.Tables(0).Rows(i)("PHOTO1")
         Dim stream As New MemoryStream(PhotoData)
@@ -150,7 +164,7 @@ Public Class Form1
     Private Sub Save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click
 
         ' Create a new connection
-        conn = New SQLBaseConnection("data source=island; uid = sysadm; pwd= sysadm ")
+        conn = New SQLBaseConnection(ConfigurationManager.AppSettings("connectionString"))
         ' Open the connection
         conn.Open()
 
@@ -175,12 +189,17 @@ Public Class Form1
         com.Parameters(4).Value = txtEmployeeID.Text
 
         ' ExecuteNonQuery returns the affected row count. Zero, meaning no matching EMPLOYEE_ID,
-        ' converts to False and shows no message.
-        If com.ExecuteNonQuery Then
-            MessageBox.Show("Record Updated")
-        End If
-
-        conn.Close()
+        ' converts to False and shows no message. A value the server refuses, such as an empty
+        ' or non-numeric salary, shows its error.
+        Try
+            If com.ExecuteNonQuery Then
+                MessageBox.Show("Record Updated")
+            End If
+        Catch se As SQLBaseException
+            MessageBox.Show(se.ErrorMessage)
+        Finally
+            conn.Close()
+        End Try
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

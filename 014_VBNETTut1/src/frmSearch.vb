@@ -54,9 +54,11 @@ Partial Public Class frmSearch
         ds = New DataSet
         'Use the SelectCommand defined above to populate the the 
         'dataset.
-        adaptor.Fill(ds, "EMPLOYEE")
-
-        conn.Close()
+        Try
+            adaptor.Fill(ds, "EMPLOYEE")
+        Finally
+            conn.Close()
+        End Try
         CreateDataBindings()
         ' Find and Clear are kept in opposite enabled states.
         cmdFind.Enabled = False
@@ -65,20 +67,25 @@ Partial Public Class frmSearch
 
 
     Private Sub cmdNavigate0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate0.Click
+        ' Before the first Find there is no EMPLOYEE table to move in.
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         BindingContext(ds, "EMPLOYEE").Position = 0
     End Sub
 
     Private Sub cmdNavigate1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate1.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' On the first record this asks for -1, which is clamped to 0, so there is no wrap to the
         ' end.
         BindingContext(ds, "EMPLOYEE").Position -= 1
     End Sub
 
     Private Sub cmdNavigate2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate2.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         BindingContext(ds, "EMPLOYEE").Position += 1
     End Sub
 
     Private Sub cmdNavigate3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNavigate3.Click
+        If Not ds.Tables.Contains("EMPLOYEE") Then Exit Sub
         ' Adding Count overshoots the last row on purpose, because the currency manager clamps any
         ' position past the end to Count - 1, so this lands on the last record.
         BindingContext(ds, "EMPLOYEE").Position += BindingContext(ds, "Employee").Count

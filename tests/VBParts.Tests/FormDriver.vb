@@ -92,6 +92,26 @@ Module FormDriver
         Return found
     End Function
 
+    ' Runs the action while the named table is away, so that a query on it fails on the server,
+    ' and returns what the action returns.
+    Function WithoutTable(Of TResult)(table As String, action As Func(Of TResult)) As TResult
+        Sql("RENAME TABLE " & table & " TO " & table & "_AWAY")
+        Try
+            Return action()
+        Finally
+            Sql("RENAME TABLE " & table & "_AWAY TO " & table)
+        End Try
+    End Function
+
+    ' Moves before the first Find, which must do nothing, then Find.
+    Function FindAfterMoves(Of T As {Form, New})() As T
+        Dim form As T = Show(Of T)()
+        Click(form, "cmdNavigate2")
+        Click(form, "cmdNavigate3")
+        Click(form, "cmdFind")
+        Return form
+    End Function
+
     ' One statement against the island database through the stand-in, for a test's own set-up,
     ' check or restore.
     Function Sql(statement As String, ParamArray values() As Object) As Object

@@ -37,6 +37,28 @@ Public Class VBNETTut4Tests
             form.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ItemLoadsCloseTheirConnectionAndSaveKeysOnTheItemAsLoaded()
+        Dim form = Show(Of VBNET_Tut4.frmSearch)()
+        Click(form, "cmdFind")
+        Assert.Equal(ConnectionState.Closed, [Get](Of Gupta.SQLBase.Data.SQLBaseConnection)(form, "conn").State)
+        Dim grid = [Get](Of DataGrid)(form, "DataGrid1")
+        Try
+            grid(0, 1) = 9
+            grid(0, 5) = 7
+            grid.CurrentCell = New DataGridCell(1, 0)
+            Assert.Equal("Records Updated", Message(Sub() Click(form, "cmdSave")))
+            Assert.Equal("7", Sql("SELECT QUANTITY FROM INVOICE_ITEM WHERE INVOICE_NO = 1001 AND ITEM_NO = 1").ToString())
+            Click(form, "cmdNavigate2")
+            Items(form).Rows.Add(1002, 4, 13, "Cap", "Red", 1, 9.75D)
+            Assert.Null(Message(Sub() Click(form, "cmdSave")))
+            Assert.Equal("3", Sql("SELECT COUNT(*) FROM INVOICE_ITEM WHERE INVOICE_NO = 1002").ToString())
+        Finally
+            Sql("UPDATE INVOICE_ITEM SET QUANTITY = 10 WHERE INVOICE_NO = 1001 AND ITEM_NO = 1")
+            form.Dispose()
+        End Try
+    End Sub
 End Class
 
 ' Invoice browse with its items grid: the jobs that parts 005 and 006 share.
@@ -47,8 +69,7 @@ Public MustInherit Class InvoiceBrowseTests(Of T As {Form, New})
 
     <Fact>
     Public Sub FindShowsTheFirstInvoiceAndItsItems()
-        Dim form = Show(Of T)()
-        Click(form, "cmdFind")
+        Dim form = FindAfterMoves(Of T)()
         Assert.Equal("1001", Text(form, "txtInvoiceNo"))
         Assert.Equal("Atlantic Outfitters", Text(form, "txtCompanyName"))
         Assert.Equal(2, Items(form).Rows.Count)

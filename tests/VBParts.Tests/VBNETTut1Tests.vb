@@ -7,8 +7,7 @@ Public Class VBNETTut1Form1Tests
 
     <Fact>
     Public Sub FindAndMovesShowTheRowAndItsPhoto()
-        Dim form = Show(Of Form1)()
-        Click(form, "cmdFind")
+        Dim form = FindAfterMoves(Of Form1)()
         Assert.Equal("101", Text(form, "txtEmployeeID"))
         Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), Photo(form))
         Click(form, "cmdNavigate2")
@@ -41,6 +40,35 @@ Public Class VBNETTut1Form1Tests
     End Sub
 
     <Fact>
+    Public Sub AnEmployeeWithoutPhotoShowsAnEmptyPicture()
+        Dim before = Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 101")
+        Sql("UPDATE EMPLOYEE SET PHOTO1 = NULL WHERE EMPLOYEE_ID = 101")
+        Dim form = Show(Of Form1)()
+        Try
+            Click(form, "cmdFind")
+            Assert.Null([Get](Of PictureBox)(form, "photo").Image)
+            Click(form, "cmdNavigate2")
+            Assert.Equal(Color.FromArgb(0, 160, 0).ToArgb(), Photo(form))
+            Click(form, "cmdNavigate0")
+            Assert.Null([Get](Of PictureBox)(form, "photo").Image)
+        Finally
+            Sql("UPDATE EMPLOYEE SET PHOTO1 = :p0 WHERE EMPLOYEE_ID = 101", before)
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASaveThatFailsShowsTheErrorAndClosesItsConnection()
+        Dim form = Show(Of Form1)()
+        Click(form, "cmdFind")
+        [Get](Of TextBox)(form, "txtSalary").Text = ""
+        Assert.Contains("CURRENT_SALARY", Message(Sub() Click(form, "cmdSave")))
+        Assert.Equal(ConnectionState.Closed, [Get](Of Gupta.SQLBase.Data.SQLBaseConnection)(form, "conn").State)
+        Assert.Equal("52000.00", Sql("SELECT CURRENT_SALARY FROM EMPLOYEE WHERE EMPLOYEE_ID = 101").ToString())
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ClearEmptiesTheBoxes()
         Dim form = Show(Of Form1)()
         Click(form, "cmdFind")
@@ -59,8 +87,7 @@ End Class
 Public Class VBNETTut1BrowseTests
     <Fact>
     Public Sub FindAndMovesShowEachEmployee()
-        Dim form = Show(Of frmSearch)()
-        Click(form, "cmdFind")
+        Dim form = FindAfterMoves(Of frmSearch)()
         Assert.Equal("Smith", Text(form, "txtLastName"))
         Click(form, "cmdNavigate1")
         Assert.Equal("101", Text(form, "txtEmployeeID"))

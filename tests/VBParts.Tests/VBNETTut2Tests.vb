@@ -1,3 +1,4 @@
+Imports Gupta.SQLBase.Data
 Imports VBNET_Tut2
 
 Public Class VBNETTut2Tests
@@ -52,6 +53,17 @@ Public Class VBNETTut2Tests
             Sql("UPDATE EMPLOYEE SET FIRST_NAME = 'Mary', EMAIL = 'mjones@island.com' WHERE EMPLOYEE_ID = 103")
             form.Dispose()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASaveThatFailsShowsTheErrorAndClosesItsConnection()
+        Dim form = FindAfterMoves(Of frmSearch2)()
+        Click(form, "cmdNavigate2")
+        [Get](Of TextBox)(form, "txtSalary").Text = "many"
+        Assert.Contains("CURRENT_SALARY", Message(Sub() Click(form, "cmdSave")))
+        Assert.Equal(ConnectionState.Closed, [Get](Of SQLBaseConnection)(form, "conn").State)
+        Assert.Equal("61000.00", Sql("SELECT CURRENT_SALARY FROM EMPLOYEE WHERE EMPLOYEE_ID = 102").ToString())
+        form.Dispose()
     End Sub
 
     <Fact>

@@ -13,9 +13,19 @@ Public Class VBNETTut5Tests
         Return form
     End Function
 
+    ' A one-colour bitmap file, as a user would pick in the dialog.
+    Shared Function BitmapFile(colour As Color) As String
+        Dim file = Path.Combine(Path.GetTempPath(), "vb-photo.bmp")
+        Using image As New Bitmap(4, 4)
+            Graphics.FromImage(image).Clear(colour)
+            image.Save(file, ImageFormat.Bmp)
+        End Using
+        Return file
+    End Function
+
     <Fact>
     Public Sub FindAndMovesShowThePhotoOfTheRowShown()
-        Dim form = Find()
+        Dim form = FindAfterMoves(Of frmSearch)()
         Assert.Equal("101", Text(form, "txtEmployeeID"))
         Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), CType(Photo(form), Bitmap).GetPixel(1, 1).ToArgb())
         Click(form, "cmdNavigate2")
@@ -32,11 +42,7 @@ Public Class VBNETTut5Tests
     <Fact>
     Public Sub SaveStoresTheChosenFileAsThePhotoOfTheEmployeeShown()
         Dim before = Sql("SELECT PHOTO1 FROM EMPLOYEE WHERE EMPLOYEE_ID = 102")
-        Dim file = Path.Combine(Path.GetTempPath(), "vb-photo.bmp")
-        Using image As New Bitmap(4, 4)
-            Graphics.FromImage(image).Clear(Color.Cyan)
-            image.Save(file, ImageFormat.Bmp)
-        End Using
+        Dim file = BitmapFile(Color.Cyan)
         Dim form = Find()
         Click(form, "cmdNavigate2")
         Try
@@ -49,6 +55,14 @@ Public Class VBNETTut5Tests
             Sql("UPDATE EMPLOYEE SET PHOTO1 = :p0 WHERE EMPLOYEE_ID = 102", before)
             form.Dispose()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASaveThatFailsSaysSo()
+        Dim form = Find()
+        Dim file = BitmapFile(Color.Cyan)
+        Assert.Equal("Save was unsuccessful", WithoutTable("EMPLOYEE", Function() Message(Sub() Answer(Sub() Click(form, "cmdSave"), FileDialog("Open", file)))))
+        form.Dispose()
     End Sub
 
     <Fact>

@@ -82,6 +82,16 @@ Public Class WebForm1Tests
     End Sub
 
     <Fact>
+    Public Sub APostBackAfterTheSessionEndedLoadsTheInvoicesAgain()
+        Dim page As New Browser()
+        page.Open()
+        Dim afterSessionEnded As New Browser() With {.Html = page.Html}
+        afterSessionEnded.Press("cmdNext")
+        Assert.Equal("1002", afterSessionEnded.Box("txtInvoiceNo"))
+        Assert.Equal("Fleece,Polo Shirt,Cap", afterSessionEnded.Styles())
+    End Sub
+
+    <Fact>
     Public Sub FirstAndLastJumpToTheEnds()
         Dim page As New Browser()
         page.Open()
