@@ -13,9 +13,11 @@ namespace NileMiddle
 		/// <param name="msg"></param>
 		public static void Log(string msg)
 		{
-            EventLog nileLog = new EventLog();
-            nileLog.Source = "nile";
-            nileLog.WriteEntry(msg, EventLogEntryType.Information);
+            using (EventLog nileLog = new EventLog())
+            {
+                nileLog.Source = "nile";
+                nileLog.WriteEntry(msg, EventLogEntryType.Information);
+            }
 		}
 
 		public static void LogDataSet(string msg, System.Data.DataSet ds)

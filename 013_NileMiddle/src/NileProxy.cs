@@ -287,7 +287,7 @@ namespace NileMiddle
                 phone = "";
                 userName = "";
                 password = "";
-                address1 = "island dr";
+                address1 = "";
                 city = "";
                 state = "";
                 zip = "";
@@ -341,9 +341,9 @@ namespace NileMiddle
             out int sessionId)
         {
             bool bRes = true;
+            SQLBaseDataReader r = null;
             try
             {
-                SQLBaseDataReader r;
                 r = SQLBaseHelper.ExecuteReader(
                     this.m_connectionString,
                     CommandType.StoredProcedure,
@@ -363,7 +363,6 @@ namespace NileMiddle
                 r.Read();
                 customerId = r.GetInt16(0);
                 sessionId = r.GetInt16(1);
-                r.Close();
             }
             catch (Exception e)
             {
@@ -371,6 +370,10 @@ namespace NileMiddle
                 NileLog.Log(e.ToString());
                 customerId = -1;
                 sessionId = -1;
+            }
+            finally
+            {
+                if (r != null) r.Close();
             }
             return bRes;
         }
