@@ -325,23 +325,18 @@ namespace JSharp_Tut5
 
 		/// <summary>
 		/// The photo box is not data-bound, so every navigation has to call this with the current
-		/// position. With no rows (after Clear, or an empty result) the picture is left empty.
+		/// position. With no rows (after Clear, or an empty result) or no photo stored, the
+		/// picture is left empty.
 		/// </summary>
 		private void  ShowPhoto(int i)
 		{
 			byte[] MyData = null;
-			if (ds.Tables["EMPLOYEE"].Rows.Count == 0)
+			if (ds.Tables["EMPLOYEE"].Rows.Count == 0 || ds.Tables["EMPLOYEE"].Rows[i].IsNull("PHOTO1"))
 			{
 				photo.Image = null;
 				return;
 			}
 			DataRow oRow = ds.Tables["EMPLOYEE"].Rows[i];
-			// An employee without a photo shows an empty picture.
-			if (oRow.IsNull("PHOTO1"))
-			{
-				photo.Image = null;
-				return;
-			}
 			MyData = ((byte[])(oRow["PHOTO1", DataRowVersion.Current]));
 			MemoryStream stream = new MemoryStream(MyData);
 
