@@ -13,8 +13,7 @@ namespace Parts.Tests
         [Fact]
         public void FindShowsTheFirstInvoiceAndItsItems()
         {
-            var form = Show<frmSearch>();
-            Click(form, "cmdFind");
+            var form = FindAfterMoves<frmSearch>();
             Assert.Equal("1001", Text(form, "txtInvoiceNo"));
             Assert.Equal("PAID", Text(form, "txtStatus"));
             Assert.Equal(2, Items(form).Rows.Count);
@@ -35,17 +34,6 @@ namespace Parts.Tests
             Assert.Equal("Sweater", Items(form).Rows[0]["STYLE"]);
             Click(form, "cmdNavigate0");
             Assert.Equal("Polo Shirt", Items(form).Rows[0]["STYLE"]);
-            form.Dispose();
-        }
-
-        [Fact]
-        public void MovesBeforeFindDoNothing()
-        {
-            var form = Show<frmSearch>();
-            Click(form, "cmdNavigate2");
-            Click(form, "cmdNavigate3");
-            Click(form, "cmdFind");
-            Assert.Equal("1001", Text(form, "txtInvoiceNo"));
             form.Dispose();
         }
 

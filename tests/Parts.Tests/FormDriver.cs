@@ -39,6 +39,16 @@ namespace Parts.Tests
             Assert.True(form.IsDisposed);
         }
 
+        // Moves before the first Find, which must do nothing, then Find.
+        public static T FindAfterMoves<T>() where T : Form, new()
+        {
+            var form = Show<T>();
+            Click(form, "cmdNavigate2");
+            Click(form, "cmdNavigate3");
+            Click(form, "cmdFind");
+            return form;
+        }
+
         // Moves before the first Find, then a Find whose query fails on the server: neither
         // throws, the error is shown and Find stays enabled. Returns the form after a Find that
         // works.

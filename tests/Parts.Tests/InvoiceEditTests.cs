@@ -73,10 +73,7 @@ namespace Parts.Tests
         [Fact]
         public void MovesBeforeFindDoNothingAndEachItemLoadClosesItsConnection()
         {
-            var form = Show<T>();
-            Click(form, "cmdNavigate2");
-            Click(form, "cmdNavigate3");
-            Click(form, "cmdFind");
+            var form = FindAfterMoves<T>();
             Assert.Equal(ConnectionState.Closed, Get<SQLBaseDataAdapter>(form, "myAdaptor").SelectCommand.Connection.State);
             Click(form, "cmdNavigate2");
             Assert.Equal("1002", Text(form, "txtInvoiceNo"));
