@@ -349,7 +349,6 @@ namespace JSharp_Tut5
 		private void  CreateDataBindings()
 		{
 			//Remove any existing data bindings
-			frmSearch SearchForm = this;
 			// Old bindings are removed first because adding a second Text binding to the same
 			// control throws.
 			txtEmployeeID.DataBindings.Clear();
@@ -372,7 +371,7 @@ namespace JSharp_Tut5
 
 			// After binding, the currency position starts at the first row, so its photo is loaded
 			// to match.
-			SearchForm.ShowPhoto(0);
+			ShowPhoto(0);
 
 			photo.Visible = true;
 		}
@@ -380,7 +379,6 @@ namespace JSharp_Tut5
 		private void  cmdFind_Click(System.Object sender, System.EventArgs e)
 		{
 			//Connect to SQLBase database
-			frmSearch SearchForm = this;
 
 			SQLBaseConnection DBConn = new SQLBaseConnection("data source=island; uid = sysadm; pwd= YOUR_PASSWORD; ini=D:\\Gupta\\SQLBase 8.5\\sql.ini ");
 
@@ -406,7 +404,7 @@ namespace JSharp_Tut5
 			}
 
 			//Create data links between screen controls and underlying dataset
-			SearchForm.CreateDataBindings();
+			CreateDataBindings();
 
 			//Set the sensitivity of function buttons
 			cmdFind.Enabled = false;
@@ -417,46 +415,42 @@ namespace JSharp_Tut5
 		{
 			// Before the first Find there is no EMPLOYEE table to move in.
 			if (!ds.Tables.Contains("EMPLOYEE")) return;
-			frmSearch SearchForm = this;
 			//WinForms architecture features a BindingContext, which is a container that manages a collection of bindings(converage of datasource and control).
 			//The Position property contains a value, which is the mechanism for retrieving the row from a DataSource that is currently bound to controls.
 			//Two properties are used in conjunction with the Position-Count and Postion - to ascertain the bounds of the dataset
 			BindingContext[ds, "EMPLOYEE"].Position = 0;
 			// Position is read back after it is set, so the photo always matches the row the text
 			// boxes show.
-			SearchForm.ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
+			ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
 		}
 
 		private void  cmdNavigate1_Click(System.Object sender, System.EventArgs e)
 		{
 			if (!ds.Tables.Contains("EMPLOYEE")) return;
-			frmSearch SearchForm = this;
 			// On the first row the position stays at 0 and the same photo is shown again.
 			if (BindingContext[ds, "EMPLOYEE"].Position > 0)
 			{
 				BindingContext[ds, "EMPLOYEE"].Position = BindingContext[ds, "EMPLOYEE"].Position - 1;
 			}
-			SearchForm.ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
+			ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
 		}
 
 		private void  cmdNavigate2_Click(System.Object sender, System.EventArgs e)
 		{
 			if (!ds.Tables.Contains("EMPLOYEE")) return;
-			frmSearch SearchForm = this;
 			// The last index is Count - 1. On the last row the position does not move.
 			if (BindingContext[ds, "EMPLOYEE"].Position < ds.Tables["EMPLOYEE"].Rows.Count - 1)
 			{
 				BindingContext[ds, "EMPLOYEE"].Position = BindingContext[ds, "EMPLOYEE"].Position + 1;
 			}
-			SearchForm.ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
+			ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
 		}
 
 		private void  cmdNavigate3_Click(System.Object sender, System.EventArgs e)
 		{
 			if (!ds.Tables.Contains("EMPLOYEE")) return;
-			frmSearch SearchForm = this;
 			BindingContext[ds, "EMPLOYEE"].Position = ds.Tables["EMPLOYEE"].Rows.Count - 1;
-			SearchForm.ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
+			ShowPhoto(BindingContext[ds, "EMPLOYEE"].Position);
 		}
 
 		private void  cmdClearFields_Click(System.Object sender, System.EventArgs e)
