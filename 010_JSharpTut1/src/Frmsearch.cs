@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.ComponentModel;
 using System.Data;
-using System.Text;
 using Gupta.SQLBase.Data;
 
 namespace JSharp_Tut1
@@ -377,7 +376,7 @@ namespace JSharp_Tut1
             try {
                 SQLBaseCommand selectstr = new SQLBaseCommand("SELECT EMPLOYEE_ID, "
                     + "LAST_NAME, FIRST_NAME, EMAIL,CURRENT_SALARY FROM EMPLOYEE " 
-                    + (new StringBuilder()).Append(sWhere).ToString(), conn);
+                    + sWhere, conn);
                 this.adapter.SelectCommand = selectstr;
                 // The parameter name must match the :sLastName placeholder in both WHERE clauses.
                 selectstr.Parameters.Add("sLastName", DbType.String);
