@@ -374,14 +374,14 @@ namespace JSharp_Tut1
                 sWhere = "WHERE LAST_NAME NOT LIKE :sLastName";
             }
             try {
-                SQLBaseCommand selectstr = new SQLBaseCommand("SELECT EMPLOYEE_ID, "
+                SQLBaseCommand selectCmd = new SQLBaseCommand("SELECT EMPLOYEE_ID, "
                     + "LAST_NAME, FIRST_NAME, EMAIL,CURRENT_SALARY FROM EMPLOYEE " 
                     + sWhere, conn);
-                this.adapter.SelectCommand = selectstr;
+                this.adapter.SelectCommand = selectCmd;
                 // The parameter name must match the :sLastName placeholder in both WHERE clauses.
-                selectstr.Parameters.Add("sLastName", DbType.String);
+                selectCmd.Parameters.Add("sLastName", DbType.String);
                 
-                selectstr.Parameters["sLastName"].Value = this.txtSearch.Text;
+                selectCmd.Parameters["sLastName"].Value = this.txtSearch.Text;
                 // Fill adds rows to an existing table, so old rows are cleared first so that a new
                 // search replaces the previous result instead of adding to it.
                 if (ds.Tables.Contains("EMPLOYEE")) {
@@ -473,32 +473,32 @@ namespace JSharp_Tut1
                 "data source=island; uid = sysadm; pwd= PASSWORD_PLACEHOLDER; "
                 + "ini=D:\\Gupta\\SQLBase 8.5\\sql.ini ");
             conn.Open();
-            SQLBaseCommand updatestr;
+            SQLBaseCommand updateCmd;
 
             // The row to update is chosen by the Employee ID text box, so editing that box changes
             // which row the values are written to.
-            updatestr = new SQLBaseCommand("UPDATE EMPLOYEE SET LAST_NAME=:"
+            updateCmd = new SQLBaseCommand("UPDATE EMPLOYEE SET LAST_NAME=:"
                 + "sLastName, FIRST_NAME=:sFirstName, EMAIL=:sEmail, "
                 + "CURRENT_SALARY=:sSalary WHERE EMPLOYEE_ID=:sEmployeeID",conn);
-            updatestr.Parameters.Add("sLastName", DbType.String, "LAST_NAME");
-            updatestr.Parameters.Add("sFirstName", DbType.String, "FIRST_NAME");
-            updatestr.Parameters.Add("sEmail", DbType.String, "EMAIL");
-            updatestr.Parameters.Add("sSalary", DbType.String, "CURRENT_SALARY");
-            updatestr.Parameters.Add("sEmployeeID", DbType.String, "EMPLOYEE_ID");
+            updateCmd.Parameters.Add("sLastName", DbType.String, "LAST_NAME");
+            updateCmd.Parameters.Add("sFirstName", DbType.String, "FIRST_NAME");
+            updateCmd.Parameters.Add("sEmail", DbType.String, "EMAIL");
+            updateCmd.Parameters.Add("sSalary", DbType.String, "CURRENT_SALARY");
+            updateCmd.Parameters.Add("sEmployeeID", DbType.String, "EMPLOYEE_ID");
 
             // Values come straight from the text boxes at the time of the click; the source column
             // names given above are not used for these values.
-            updatestr.Parameters["sLastName"].Value = this.txtLastName.Text;
-            updatestr.Parameters["sFirstName"].Value = this.txtFirstName.Text;
-            updatestr.Parameters["sEmail"].Value = this.txtEmail.Text;
-            updatestr.Parameters["sSalary"].Value = this.txtSalary.Text;
-            updatestr.Parameters["sEmployeeID"].Value = this.txtEmployeeID.Text;
+            updateCmd.Parameters["sLastName"].Value = this.txtLastName.Text;
+            updateCmd.Parameters["sFirstName"].Value = this.txtFirstName.Text;
+            updateCmd.Parameters["sEmail"].Value = this.txtEmail.Text;
+            updateCmd.Parameters["sSalary"].Value = this.txtSalary.Text;
+            updateCmd.Parameters["sEmployeeID"].Value = this.txtEmployeeID.Text;
 
             // The message appears only when exactly one row changed; if no row matches the ID, no
             // message is shown.
             // A value the server refuses, such as a salary that is not a number, shows its error.
             try {
-                if (updatestr.ExecuteNonQuery() == 1) {
+                if (updateCmd.ExecuteNonQuery() == 1) {
                     MessageBox.Show("Record Updated", "Message");
                 }
             }
