@@ -446,14 +446,14 @@ public class frmSearch: Form
 	private void cmdNavigate2_Click(Object sender, EventArgs e) {
 		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
 		// Next stops at the last row. With 5 invoices, position 4 stays at 4.
-		if (BindingContext[ds, "INVOICE"].Position < (int)ds.Tables["INVOICE"].Rows.Count - 1)
+		if (BindingContext[ds, "INVOICE"].Position < ds.Tables["INVOICE"].Rows.Count - 1)
 			BindingContext[ds, "INVOICE"].Position = BindingContext[ds, "INVOICE"].Position + 1;
 		CreateInvoiceSet();
 	}
 
 	private void cmdNavigate3_Click(Object sender, EventArgs e) {
 		if (ds == null || !ds.Tables.Contains("INVOICE")) return;
-		BindingContext[ds, "INVOICE"].Position = (int)ds.Tables["INVOICE"].Rows.Count - 1;
+		BindingContext[ds, "INVOICE"].Position = ds.Tables["INVOICE"].Rows.Count - 1;
 		CreateInvoiceSet();
 	}
 
