@@ -504,7 +504,6 @@ public class frmSearch: Form
 		if (DataGrid1.CurrentCell.ColumnNumber == 4) {
 			MyCombo.Width=DataGrid1.GetCurrentCellBounds().Width;
 		}
-		;
 	}
 
 	private void MyCombo_TextChanged(Object sender, EventArgs e) {
@@ -513,10 +512,8 @@ public class frmSearch: Form
 			if ((DataGrid1[DataGrid1.CurrentCell] + "")=="") {
 				SendKeys.Send("*");
 			}
-			;
 			DataGrid1[DataGrid1.CurrentCell]=MyCombo.Text;
 		}
-		;
 	}
 
 	private void DataGrid1_CurrentCellChanged(Object sender, EventArgs e) {
@@ -535,7 +532,6 @@ public class frmSearch: Form
 			MyCombo.Visible=false;
 			MyCombo.Width=0;
 		}
-		;
 	}
 
 	private void DataGrid1_TextChanged(Object sender, EventArgs e) {
@@ -544,9 +540,7 @@ public class frmSearch: Form
 			if ((DataGrid1[DataGrid1.CurrentCell] + "")=="") {
 				SendKeys.Send("*");
 			}
-			;
 		}
-		;
 		DataGrid1.Text=MyCombo.SelectedText;
 	}
 
@@ -571,7 +565,6 @@ public class frmSearch: Form
 				MessageBox.Show("Records Updated", "Message");
 			}
 		}
-		;
 	}
 }
 }
