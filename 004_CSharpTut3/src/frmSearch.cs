@@ -453,14 +453,14 @@ namespace CSharp_Tut3
 			// are set, or it reads the previous invoice number.
 			invoiceParam.Value = txtInvoiceNo.Text;
 			cmd.Parameters.Add(invoiceParam);
-			SQLBaseDataAdapter localA;
-			localA = new SQLBaseDataAdapter(cmd);
+			SQLBaseDataAdapter localAdapter;
+			localAdapter = new SQLBaseDataAdapter(cmd);
 			DataSet localDS;
 			// Maps the adapter's default "Table" result to Invoice_Item, the name the grid looks
 			// up.
-			localA.TableMappings.Add("Table", "Invoice_Item");
+			localAdapter.TableMappings.Add("Table", "Invoice_Item");
 			localDS = new DataSet();
-			localA.Fill(localDS,"Invoice_Item");
+			localAdapter.Fill(localDS,"Invoice_Item");
 			DataGrid1.DataSource = localDS.Tables["Invoice_Item"];
 
 			localConn.Close();
