@@ -176,11 +176,11 @@ Public Class WebForm1
 
     ' HANDLER FOR NEXT BUTTON
     Private Sub cmdNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNext.Click
-        Dim numRows As Object
+        Dim nextRow As Object
         ' INCREMENT CURRENT RECORD WE'RE LOOKING AT, IF THERE'S ANOTHER 
         ' ONE TO LOOK AT 
-        numRows = Session("iRowCounter") + 1
-        If numRows < (Session("dsCustomers").Tables("INVOICE").Rows.Count) Then
+        nextRow = Session("iRowCounter") + 1
+        If nextRow < (Session("dsCustomers").Tables("INVOICE").Rows.Count) Then
             Session("iRowCounter") = Session("iRowCounter") + 1
             BindNewRow()
         End If
